@@ -144,7 +144,7 @@ Public Module DataProvider
         ' until the reply arrives. The status code is not checked: an error page simply parses to
         ' an empty table.
         Using client As New HttpClient()
-            Using request As New HttpRequestMessage(HttpMethod.Post, "https://app.readingtrainer.example/api/retrieve.aspx")
+            Using request As New HttpRequestMessage(HttpMethod.Post, SettingsProvider.ServerAddress & "/api/retrieve.aspx")
                 request.Content = New FormUrlEncodedContent(requestParameters)
                 Using response As HttpResponseMessage = client.Send(request)
                     ' The single-column layout is shared with DB_GetGlobalSetting. The table name
@@ -166,7 +166,7 @@ Public Module DataProvider
                     {"languagecode", Bribetro.SettingsProvider.UiLanguage}
                     }
         Using client As New HttpClient()
-            Using request As New HttpRequestMessage(HttpMethod.Post, "https://app.readingtrainer.example/api/retrieve.aspx")
+            Using request As New HttpRequestMessage(HttpMethod.Post, SettingsProvider.ServerAddress & "/api/retrieve.aspx")
                 request.Content = New FormUrlEncodedContent(requestParameters)
                 Using response As HttpResponseMessage = client.Send(request)
                     Return DataProvider.ParseResults("countries", response.Content.ReadAsStringAsync.Result, "L,S,S,S,S,S,S", "CountryID,CountryCode_3Digit,CountryCode_3Char,CountryCode_2Char,EnglishName,NativeName,NameInSelectedLanguage")
@@ -181,7 +181,7 @@ Public Module DataProvider
                     {"languagecode", Bribetro.SettingsProvider.UiLanguage}
                     }
         Using client As New HttpClient()
-            Using request As New HttpRequestMessage(HttpMethod.Post, "https://app.readingtrainer.example/api/retrieve.aspx")
+            Using request As New HttpRequestMessage(HttpMethod.Post, SettingsProvider.ServerAddress & "/api/retrieve.aspx")
                 request.Content = New FormUrlEncodedContent(requestParameters)
                 Using response As HttpResponseMessage = client.Send(request)
                     Return DataProvider.ParseResults("provinces", response.Content.ReadAsStringAsync.Result, "L,L,S", "StateProvinceID,CountryID,StateProvinceName")
@@ -196,7 +196,7 @@ Public Module DataProvider
                     {"languagecode", Bribetro.SettingsProvider.UiLanguage}
                     }
         Using client As New HttpClient()
-            Using request As New HttpRequestMessage(HttpMethod.Post, "https://app.readingtrainer.example/api/retrieve.aspx")
+            Using request As New HttpRequestMessage(HttpMethod.Post, SettingsProvider.ServerAddress & "/api/retrieve.aspx")
                 request.Content = New FormUrlEncodedContent(requestParameters)
                 Using response As HttpResponseMessage = client.Send(request)
                     Return DataProvider.ParseResults("cities", response.Content.ReadAsStringAsync.Result, "L,L,S", "CityDistrictID,StateProvinceID,CityDistrictName")
@@ -211,7 +211,7 @@ Public Module DataProvider
                     {"languagecode", Bribetro.SettingsProvider.UiLanguage}
                     }
         Using client As New HttpClient()
-            Using request As New HttpRequestMessage(HttpMethod.Post, "https://app.readingtrainer.example/api/retrieve.aspx")
+            Using request As New HttpRequestMessage(HttpMethod.Post, SettingsProvider.ServerAddress & "/api/retrieve.aspx")
                 request.Content = New FormUrlEncodedContent(requestParameters)
                 Using response As HttpResponseMessage = client.Send(request)
                     Return DataProvider.ParseResults("schools", response.Content.ReadAsStringAsync.Result, "L,L,S", "SchoolID,CityDistrictID,SchoolName")
@@ -224,7 +224,7 @@ Public Module DataProvider
                     {"cmd", "login"}, {"username", UsrName}, {"password", UsrPass}, {"product", ModuleName}
                     }
         Using client As New HttpClient()
-            Using request As New HttpRequestMessage(HttpMethod.Post, "https://app.readingtrainer.example/api/retrieve.aspx")
+            Using request As New HttpRequestMessage(HttpMethod.Post, SettingsProvider.ServerAddress & "/api/retrieve.aspx")
                 request.Content = New FormUrlEncodedContent(requestParameters)
                 Using response As HttpResponseMessage = client.Send(request)
                     ' The positions in this layout are relied on elsewhere: item 2 (PUID), 3
@@ -242,7 +242,7 @@ Public Module DataProvider
                     {"cmd", "userstats"}, {"username", UsrName}, {"password", UsrPass}, {"product", ModuleName}, {"contentlanguage", CntLanguage}
                     }
         Using client As New HttpClient()
-            Using request As New HttpRequestMessage(HttpMethod.Post, "https://app.readingtrainer.example/api/retrieve.aspx")
+            Using request As New HttpRequestMessage(HttpMethod.Post, SettingsProvider.ServerAddress & "/api/retrieve.aspx")
                 request.Content = New FormUrlEncodedContent(requestParameters)
                 Using response As HttpResponseMessage = client.Send(request)
                     Return DataProvider.ParseResults("userstats", response.Content.ReadAsStringAsync.Result,
@@ -259,7 +259,7 @@ Public Module DataProvider
                     {"cmd", "getuserstages"}, {"username", TheCode.UserInfo.Rows(0).Item(3)}, {"password", TheCode.UserInfo.Rows(0).Item(4)}, {"storylanguage", SettingsProvider.ContentLanguage}, {"productcode", TheCode.Running}
                     }
         Using client As New HttpClient()
-            Using request As New HttpRequestMessage(HttpMethod.Post, "https://app.readingtrainer.example/api/retrieve.aspx")
+            Using request As New HttpRequestMessage(HttpMethod.Post, SettingsProvider.ServerAddress & "/api/retrieve.aspx")
                 request.Content = New FormUrlEncodedContent(requestParameters)
                 Using response As HttpResponseMessage = client.Send(request)
                     Return DataProvider.ParseResults("userstats", response.Content.ReadAsStringAsync.Result,
@@ -278,7 +278,7 @@ Public Module DataProvider
                     {"storylanguage", SettingsProvider.ContentLanguage}, {"productcode", TheCode.Running}, {"stageno", TheCode.CurrentStage}
                     }
         Using client As New HttpClient()
-            Using request As New HttpRequestMessage(HttpMethod.Post, "https://app.readingtrainer.example/api/retrieve.aspx")
+            Using request As New HttpRequestMessage(HttpMethod.Post, SettingsProvider.ServerAddress & "/api/retrieve.aspx")
                 request.Content = New FormUrlEncodedContent(requestParameters)
                 Using response As HttpResponseMessage = client.Send(request)
                     Return DataProvider.ParseResults("userstats", response.Content.ReadAsStringAsync.Result,
@@ -294,7 +294,7 @@ Public Module DataProvider
                     {"productcode", TheCode.Running}, {"storylanguage", SettingsProvider.ContentLanguage}
                     }
         Using client As New HttpClient()
-            Using request As New HttpRequestMessage(HttpMethod.Post, "https://app.readingtrainer.example/api/retrieve.aspx")
+            Using request As New HttpRequestMessage(HttpMethod.Post, SettingsProvider.ServerAddress & "/api/retrieve.aspx")
                 request.Content = New FormUrlEncodedContent(requestParameters)
                 Using response As HttpResponseMessage = client.Send(request)
                     ' DateEntered is a D column, so the server must send it in the fixed year,
@@ -395,7 +395,7 @@ Public Module DataProvider
                                                                         {"answeringtimegoal", db_answeringtimegoal}
                                                                         }
         Using client As New HttpClient()
-            Using request As New HttpRequestMessage(HttpMethod.Post, "https://app.readingtrainer.example/api/retrieve.aspx")
+            Using request As New HttpRequestMessage(HttpMethod.Post, SettingsProvider.ServerAddress & "/api/retrieve.aspx")
                 request.Content = New FormUrlEncodedContent(requestParameters)
                 Using response As HttpResponseMessage = client.Send(request)
                     ' The reply is returned unchecked. Callers decide success from Result and
@@ -414,7 +414,7 @@ Public Module DataProvider
                     {"cmd", "getsetting"}, {"settingname", SettingName}
                     }
         Using client As New HttpClient()
-            Using request As New HttpRequestMessage(HttpMethod.Post, "https://app.readingtrainer.example/api/retrieve.aspx")
+            Using request As New HttpRequestMessage(HttpMethod.Post, SettingsProvider.ServerAddress & "/api/retrieve.aspx")
                 request.Content = New FormUrlEncodedContent(requestParameters)
                 Using response As HttpResponseMessage = client.Send(request)
                     Using TableReturn As DataTable = DataProvider.ParseResults("username", response.Content.ReadAsStringAsync.Result, "S", "checkresult")
@@ -434,7 +434,7 @@ Public Module DataProvider
                     {"productcode", TheCode.Running}, {"licensekey", LicenseKey}
                     }
         Using client As New HttpClient()
-            Using request As New HttpRequestMessage(HttpMethod.Post, "https://app.readingtrainer.example/api/retrieve.aspx")
+            Using request As New HttpRequestMessage(HttpMethod.Post, SettingsProvider.ServerAddress & "/api/retrieve.aspx")
                 request.Content = New FormUrlEncodedContent(requestParameters)
                 Using response As HttpResponseMessage = client.Send(request)
                     ' Only the first cell of the reply is returned. An empty reply throws rather
@@ -452,7 +452,7 @@ Public Module DataProvider
                     {"cmd", "getgameranks"}, {"loginname", TheCode.UserInfo.Rows(0).Item(3)}, {"loginpass", TheCode.UserInfo.Rows(0).Item(4)}, {"gameno", TheCode.CurrentGameNo}
                     }
         Using client As New HttpClient()
-            Using request As New HttpRequestMessage(HttpMethod.Post, "https://app.readingtrainer.example/api/retrieve.aspx")
+            Using request As New HttpRequestMessage(HttpMethod.Post, SettingsProvider.ServerAddress & "/api/retrieve.aspx")
                 request.Content = New FormUrlEncodedContent(requestParameters)
                 Using response As HttpResponseMessage = client.Send(request)
                     Return DataProvider.ParseResults("gameranks", response.Content.ReadAsStringAsync.Result,
@@ -471,7 +471,7 @@ Public Module DataProvider
                     {"contentlanguage", SettingsProvider.ContentLanguage}
                     }
         Using client As New HttpClient()
-            Using request As New HttpRequestMessage(HttpMethod.Post, "https://app.readingtrainer.example/api/retrieve.aspx")
+            Using request As New HttpRequestMessage(HttpMethod.Post, SettingsProvider.ServerAddress & "/api/retrieve.aspx")
                 request.Content = New FormUrlEncodedContent(requestParameters)
                 Using response As HttpResponseMessage = client.Send(request)
                     Dim loOUT = DataProvider.ParseResults("gameranks", response.Content.ReadAsStringAsync.Result,
@@ -489,7 +489,7 @@ Public Module DataProvider
                     {"cmd", "dictionary"}
                     }
         Using client As New HttpClient()
-            Using request As New HttpRequestMessage(HttpMethod.Post, "https://app.readingtrainer.example/api/retrieve.aspx")
+            Using request As New HttpRequestMessage(HttpMethod.Post, SettingsProvider.ServerAddress & "/api/retrieve.aspx")
                 request.Content = New FormUrlEncodedContent(requestParameters)
                 Using response As HttpResponseMessage = client.Send(request)
                     Return DataProvider.ParseResults("dictionary", response.Content.ReadAsStringAsync.Result,

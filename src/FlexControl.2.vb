@@ -271,6 +271,7 @@ Partial Public Class FlexControl
         Return ReturnString
     End Function
 
+    Private _TextID As Long = -1
     Public Property TextID As Long
         Get
             Return _TextID
@@ -278,6 +279,11 @@ Partial Public Class FlexControl
         Set(value As Long)
             _TextID = value
         End Set
+    End Property
+    Public ReadOnly Property This As FlexControl
+        Get
+            Return Me
+        End Get
     End Property
 
     ''' <summary>
@@ -309,13 +315,14 @@ Partial Public Class FlexControl
     ''' turned off and every corner radius becomes 0. Face colours, chrome, icon and text settings
     ''' are left unchanged.
     ''' </summary>
-    Public Sub SetFaceOnly()
+    Public Function SetFaceOnly() As FlexControl
         SetFrameWidth(0)
         SetFrameBedWidth(0)
         SetFaceBedWidth(0)
         SetLensEffect(False)
         SetRadius(New RadiusClass(0, 0, 0, 0))
-    End Sub
+        Return Me
+    End Function
 
     ''' <summary>
     ''' Stores the value without any range check. SetFaceOnly passes 0 here.

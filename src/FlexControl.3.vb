@@ -689,7 +689,7 @@ Partial Public Class FlexControl
     ' * Font
     ' *************************************************************************************************************************
 
-    Sub SetFont(Family As FontFamily, Size As Single, Style As FontStyle)
+    Sub SetFont(Family As FontFamily, Size As Single, Optional Style As FontStyle = FontStyle.Regular)
         ' Family, size and style are stored as three separate values, and no Font object is built
         ' here. Size is not checked, so zero or a negative value is stored unchanged for whatever
         ' later uses these values.

@@ -108,7 +108,7 @@ Partial Public Class FlexControl
     ''' </summary>
     Public Sub SetTextOrientation(ByVal textpadding As Padding, ByVal horizontal As TextProvider.TextHorizontalAlignEnum,
                                   ByVal vertical As TextProvider.TextVerticalAlignEnum,
-                                  ByVal scaling As TextProvider.TextScalingEnum, ByVal paragraphspace As Single)
+                                  ByVal scaling As TextProvider.TextScalingEnum, Optional ByVal paragraphspace As Single = 0)
         MyTextPadding = textpadding
         MyTextArea = New Rectangle(textpadding.Left, textpadding.Top, MyBounds.Width - textpadding.Left - textpadding.Right, MyBounds.Height - textpadding.Top - textpadding.Bottom)
         MyTextHalign = horizontal
@@ -639,6 +639,7 @@ Partial Public Class FlexControl
             HasTabStop = value
         End Set
     End Property
+    Private _ForceAlwaysRedraw As Boolean
     Public Property ForceAlwaysRedraw As Boolean
         Get
             Return _ForceAlwaysRedraw

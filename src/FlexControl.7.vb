@@ -262,9 +262,9 @@ Partial Public Class FlexControl
 
     Public Delegate Sub LeftMouseButtonDownEventHandler(sender As Object, e As EventArgs)
     Public Delegate Sub LeftMouseButtonUpEventHandler(sender As Object, e As EventArgs)
-    Private Delegate Sub MyBoundsChangedEventHandler(sender As Object, e As EventArgs)
-    Private Delegate Sub MyRadiusChangedEventHandler(sender As Object, e As EventArgs)
-    Private Delegate Sub MyScaleChangedEventHandler(sender As Object, e As EventArgs)
+    Public Delegate Sub MyBoundsChangedEventHandler(sender As Object, e As EventArgs)
+    Public Delegate Sub MyRadiusChangedEventHandler(sender As Object, e As EventArgs)
+    Public Delegate Sub MyScaleChangedEventHandler(sender As Object, e As EventArgs)
 
 #Enable Warning IDE1006 ' Naming Styles
 #Enable Warning IDE0066 ' Convert switch statement to expression

@@ -42,6 +42,21 @@ Public Class FlexPanel
             Return FindAnyControl(Me, Name)
         End Get
     End Property
+    Public ReadOnly Property Item(Name As String) As Control
+        Get
+            Return FindAnyControl(Me, Name)
+        End Get
+    End Property
+    Public ReadOnly Property Component(Name As String) As Control
+        Get
+            Return FindAnyControl(Me, Name)
+        End Get
+    End Property
+    Public ReadOnly Property This As FlexPanel
+        Get
+            Return Me
+        End Get
+    End Property
     ''' <summary>
     ''' Depth-first search that returns the first control with the name, or Nothing if none matches.
     ''' </summary>

@@ -27,6 +27,21 @@ Public Module SettingsProvider
         End Set
     End Property
 
+    ''' <summary>
+    ''' The addresses of the company's two hosts. A run may point both at another server with the
+    ''' environment variable BRIBETRO_SERVER (for example http://127.0.0.1:5000).
+    ''' </summary>
+    Public ReadOnly Property ServerAddress As String
+        Get
+            Return If(Environment.GetEnvironmentVariable("BRIBETRO_SERVER"), "https://app.readingtrainer.example")
+        End Get
+    End Property
+    Public ReadOnly Property RegistrationServerAddress As String
+        Get
+            Return If(Environment.GetEnvironmentVariable("BRIBETRO_SERVER"), "https://app.registration.example")
+        End Get
+    End Property
+
     Public Property MusicOn As Boolean
         Get
             Return CBool(GetSetting(SettingsAppName, "Common", "Music On", CStr(True)))

@@ -1020,6 +1020,51 @@ Public Module TextProvider
     Public Enum ValidationFor
         Phone
         Mail
+        PhoneNumber = Phone
+    End Enum
+    Public Enum TextEnum
+        New_User = 9
+        Login_Information = 10
+        CreateUser_UserName = 11
+        CreateUser_CheckAvailability = 12
+        CreateUser_UserNameExplanation = 13
+        CreateUser_Password = 14
+        Show_Password = 15
+        CreateUser_PasswordExplanation = 16
+        Personal_Information = 17
+        CreateUser_NameSurname = 18
+        CreateUser_NameSurnameExplanation = 19
+        CreateUser_NickName = 20
+        CreateUser_NickNameExplanation = 21
+        Contact_Information = 22
+        CreateUser_PhoneNumber = 23
+        CreateUser_PhoneNumberExplanation = 24
+        CreateUser_EmailAddress = 25
+        CreateUser_EmailAddressExplanation = 26
+        Geo_Information = 27
+        CreateUser_Country = 28
+        CreateUser_CountryExplanation = 29
+        CreateUser_State = 30
+        CreateUser_StateExplanation = 31
+        CreateUser_City = 32
+        CreateUser_CityExplanation = 33
+        Timezone = 34
+        CreateUser_TimezoneExplanation = 35
+        Education_Information = 36
+        CreateUser_EducationStatus = 37
+        Student = 38
+        Graduate = 39
+        Teacher = 40
+        No_Student = 41
+        CreateUser_EducationExplanation = 42
+        CreateUser_School = 43
+        CreateUser_SchoolExplanation = 44
+        CreateUser_GradeClass = 45
+        CreateUser_GradeClassExplanation = 46
+        BasicInfo_Title = 47
+        BasicInfo_Text = 48
+        Go_Back = 49
+        Proceed = 51
     End Enum
     Public Enum ProperTypeEnum
         ALLCAPS

@@ -142,7 +142,7 @@ Partial Module TheCode
             {"createdthru", "Bribetro"}
         }
         Using client As New Net.Http.HttpClient()
-            Using request As New HttpRequestMessage(HttpMethod.Post, "https://app.registration.example/api/retrieve.aspx") With {
+            Using request As New HttpRequestMessage(HttpMethod.Post, SettingsProvider.RegistrationServerAddress & "/api/retrieve.aspx") With {
                 .Content = New FormUrlEncodedContent(wpostinfo)
             }
                 Using response As HttpResponseMessage = client.Send(request)

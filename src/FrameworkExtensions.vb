@@ -1,0 +1,24 @@
+''' <summary>
+''' Members the code calls that .NET Framework 4.8 does not have: Random.Shuffle and HttpClient.Send.
+''' </summary>
+Public Module FrameworkExtensions
+    ''' <summary>
+    ''' Shuffles the array in place (Fisher-Yates).
+    ''' </summary>
+    <Runtime.CompilerServices.Extension>
+    Public Sub Shuffle(Of T)(rng As Random, values As T())
+        For i = values.Length - 1 To 1 Step -1
+            Dim j As Integer = rng.Next(i + 1)
+            Dim temp As T = values(i)
+            values(i) = values(j)
+            values(j) = temp
+        Next
+    End Sub
+    ''' <summary>
+    ''' Sends the request and waits for the response.
+    ''' </summary>
+    <Runtime.CompilerServices.Extension>
+    Public Function Send(client As Net.Http.HttpClient, request As Net.Http.HttpRequestMessage) As Net.Http.HttpResponseMessage
+        Return client.SendAsync(request).GetAwaiter().GetResult()
+    End Function
+End Module
