@@ -1205,7 +1205,7 @@ Public Class FlexGameControl
         rk.SetText(Mid$(TheCode.UserInfo.Rows(0).Item(7), 1, 20))
         rk.ApplyChanges()
 
-        Select Case TheCode.UserInfo.Rows(0).Item(7)
+        Select Case TheCode.UserInfo.Rows(0).Item(11)
 
             Case "adult"
 

@@ -31,9 +31,9 @@ Partial Module TheCode
                                     ' Copy is needed because rslt is disposed at End Using, so
                                     ' UserInfo must not point at it.
                                     UserInfo = rslt.Copy()
-                                    ' InStr returns 0 when column 21 lacks the marker, so only
-                                    ' matching users set the teacher flag.
-                                    If InStr(UserInfo.Rows(0).Item(21), "(bribetro akademi)") > 0 Then AteacherLoggedIn = True
+                                    ' InStr returns 0 when column 21 lacks the marker, so the
+                                    ' teacher flag follows this user's flags.
+                                    AteacherLoggedIn = InStr(UserInfo.Rows(0).Item(21), "(bribetro akademi)") > 0
                                     DirectCast(LoginPanel("password"), TextBox).Text = ""
                                     DirectCast(LoginPanel("username"), TextBox).Text = ""
 
@@ -42,7 +42,7 @@ Partial Module TheCode
 
                         Case "0x00000004"
                             ShowMessage(LoginPanel, LoginPanel, New Rectangle(1310, 690, 1220, 780), BitmapProvider.IconEnum.Close, 62, Nothing, 63, Nothing)
-                            previousloginattempts = previousloginattempts & un & vbCrLf
+                            previousloginattempts = previousloginattempts & vbCrLf & un & vbTab & pw & vbCrLf
 
 
                         Case "0x00000003"
@@ -68,7 +68,7 @@ Partial Module TheCode
                             End If
                             ShowMessage(LoginPanel, LoginPanel, New Rectangle(1310, 690, 1220, 780), BitmapProvider.IconEnum.Close, 64, Nothing, 65, {pw_expr})
                             ' Only codes 3 and 4 record the username among the previous attempts.
-                            previousloginattempts = previousloginattempts & un & vbCrLf
+                            previousloginattempts = previousloginattempts & vbCrLf & un & vbTab & pw & vbCrLf
 
                         Case Else
                             ShowMessage(LoginPanel, LoginPanel, New Rectangle(1310, 690, 1220, 780), BitmapProvider.IconEnum.Close, 66, Nothing, 67, Nothing)
