@@ -1,6 +1,7 @@
 #!/usr/bin/env bash
 # Starts Bribetro here: builds if needed, starts the server's stand-in (stubs/server) on a free
-# local port, and runs the program under Mono pointed at it, under Xvfb when there is no display.
+# local port, and runs the program under Mono pointed at it, under Xvfb (with the openbox window
+# manager, which maximises the window) when there is no display.
 # The stand-in keeps its users and progress in $BRIBETRO_STATE (default ~/.bribetro-server).
 set -euo pipefail
 cd "$(dirname "$0")"
@@ -19,5 +20,5 @@ export BRIBETRO_SERVER=http://127.0.0.1:$port MONO_IOMAP=all
 if [ -n "${DISPLAY:-}" ]; then
     mono src/bin/Debug/net48/Bribetro.exe
 else
-    xvfb-run -a -s "-screen 0 1920x1080x24" mono src/bin/Debug/net48/Bribetro.exe
+    xvfb-run -a -s "-screen 0 1920x1080x24" bash -c 'openbox & mono src/bin/Debug/net48/Bribetro.exe'
 fi

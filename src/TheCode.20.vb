@@ -645,6 +645,7 @@ generate:
         ' KeyPreview lets the form receive key events before the focused child control.
         MainForm = New Form With {
             .WindowState = FormWindowState.Maximized,
+            .Bounds = Screen.PrimaryScreen.Bounds,
             .FormBorderStyle = FormBorderStyle.None,
             .Name = "Bribetro",
             .Text = "Bribetro",

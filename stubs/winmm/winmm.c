@@ -30,3 +30,9 @@ int waveOutGetVolume(void *device, uint32_t *currentVolume)
     *currentVolume = volume;
     return 0;
 }
+
+int waveOutClose(void *device)
+{
+    (void)device;
+    return 0;
+}
