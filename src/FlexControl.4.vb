@@ -575,6 +575,13 @@ Partial Public Class FlexControl
 
         AddHandler Me.PreviewKeyDown, AddressOf TheCode.PreviewKeyHandler
 
+        ' Mono loads a control as soon as it joins a hidden panel, before it is set up, where Windows
+        ' loads it when it is first shown; the scaling then waits for that first showing.
+        If Visible Then BeginInitialisation() Else AddHandler Me.VisibleChanged, AddressOf FirstShown
+    End Sub
+    Private Sub FirstShown(sender As Object, e As EventArgs)
+        If Not Visible Then Exit Sub
+        RemoveHandler Me.VisibleChanged, AddressOf FirstShown
         BeginInitialisation()
     End Sub
     ''' <summary>
