@@ -959,6 +959,7 @@ Partial Module TheCode
             db.TextID = ExcControl.TextID
             db.ApplyChanges()
             db = ExcInfoPanel("db bpm")
+            db.SetText(ExcControl.BPM & " " & TextProvider.GetParameteredText(187, Nothing))
             db.ApplyChanges()
             db = ExcInfoPanel("db timing")
             ' The "#,##0" format adds group separators and drops decimals. For example, 90 gives
@@ -996,6 +997,7 @@ Partial Module TheCode
             db.ApplyChanges()
             db = ExcResultPanel("db quiz time")
             db.SetText(TextProvider.GoalText(ExcControl.QuizTimer.TimeElapsed.TotalMilliseconds, "t"))
+            db.ApplyChanges()
             db = ExcResultPanel("db total objects")
             ' This uses the same "#,##0" grouping, so for example 1315 objects show as "1,315".
             db.SetText(ExcControl.TotalObjectCount.ToString("#,##0"))
@@ -1005,6 +1007,7 @@ Partial Module TheCode
             db.ApplyChanges()
             db = ExcResultPanel("db objects")
             db.TextParameters = {ExcControl.ObjectCount, ExcControl.ColourCount}
+            db.ApplyChanges()
             db = ExcResultPanel("mandatory objective")
             db.TextParameters = {ExcControl.ObjectCount / 4}
             db.ApplyChanges()
