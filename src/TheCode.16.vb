@@ -1678,7 +1678,7 @@ Partial Module TheCode
                         ' each story rebuilds these lines with its own goals from columns 36 and
                         ' 37. The split is on the whole CR LF pair, and text 145 must give at
                         ' least five lines, or the loop below throws IndexOutOfRangeException.
-                        optionals = TextProvider.GetParameteredText(145, {TextProvider.GoalText(1 * 60 * 1000, "r"), TextProvider.GoalText(1 * 60 * 1000 + 10000, "q")}).Split(vbCrLf)
+                        optionals = TextProvider.GetParameteredText(145, {TextProvider.GoalText(1 * 60 * 1000, "r"), TextProvider.GoalText(1 * 60 * 1000 + 10000, "q")}).Split({vbCrLf}, StringSplitOptions.None)
 
                         For i = 0 To 4
 
@@ -2151,7 +2151,7 @@ Partial Module TheCode
         questions.ApplyChanges()
 
         '-------------------- EVALUATE THE EXCERCISE
-        optionals = TextProvider.GetParameteredText(145, {TextProvider.GoalText(r.Item(36), "r"), TextProvider.GoalText(r.Item(37), "q")}).Split(vbCrLf)
+        optionals = TextProvider.GetParameteredText(145, {TextProvider.GoalText(r.Item(36), "r"), TextProvider.GoalText(r.Item(37), "q")}).Split({vbCrLf}, StringSplitOptions.None)
 
         ' Refills the five result rows from text 145, rebuilt with this story's goals. The text is
         ' split on the whole CR LF pair, so a line ended by a lone LF stays joined to the next and

@@ -874,7 +874,7 @@ Partial Module TheCode
                 End With
                 ' This only gives the rows text while the panel is being built. Each run replaces
                 ' it with lines from text 179 at 923.
-                LineArr = TextProvider.GetParameteredText(145, New String() {TextProvider.GoalText(60000, "r"), TextProvider.GoalText(70000, "q")}).Split(vbCrLf)
+                LineArr = TextProvider.GetParameteredText(145, New String() {TextProvider.GoalText(60000, "r"), TextProvider.GoalText(70000, "q")}).Split({vbCrLf}, StringSplitOptions.None)
                 ' There are exactly five rows, named "db optional objective 1" to "db optional
                 ' objective 5". The fill loop at 924 looks them up by those names. Row k starts at
                 ' y = 106 + k * 106 and is 104 high. For k = 4 that gives y 530 and a bottom edge
@@ -1011,7 +1011,7 @@ Partial Module TheCode
             db = ExcResultPanel("mandatory objective")
             db.TextParameters = {ExcControl.ObjectCount / 4}
             db.ApplyChanges()
-            LineArr = TextProvider.GetParameteredText(179, New String() {ExcControl.ObjectCount / 4 * 2, ExcControl.ObjectCount / 4 * 3, TextProvider.GoalText(ExcControl.QuizGoal, "q")}).Split(vbCrLf)
+            LineArr = TextProvider.GetParameteredText(179, New String() {ExcControl.ObjectCount / 4 * 2, ExcControl.ObjectCount / 4 * 3, TextProvider.GoalText(ExcControl.QuizGoal, "q")}).Split({vbCrLf}, StringSplitOptions.None)
             ' Each of the five result rows takes one line of the multi-line text 179, split on
             ' CRLF. The text must hold at least five lines, or LineArr(k) fails for the missing
             ' ones. It is the same text and the same three values as the briefing's optional box,
