@@ -175,7 +175,7 @@ Public Module TextProvider
                                                 total = XSP
                                                 For i = 0 To dx.Count - 1
                                                     TXTGR1.DrawString(wrdz(dx(i)), font, LGB, x, y)
-                                                    If i > 0 Then x += total
+                                                    x += total
                                                     x += SZ(dx(i)).Width
                                                 Next
                                             ' Line width h is the word widths plus one XSP per
@@ -196,7 +196,7 @@ Public Module TextProvider
                                                 total = XSP
                                                 For i = 0 To dx.Count - 1
                                                     TXTGR1.DrawString(wrdz(dx(i)), font, LGB, x, y)
-                                                    If i > 0 Then x += total
+                                                    x += total
                                                     x += SZ(dx(i)).Width
                                                 Next
                                             ' A line wider than the scratch gets a negative x and
@@ -216,7 +216,7 @@ Public Module TextProvider
                                                 total = XSP
                                                 For i = 0 To dx.Count - 1
                                                     TXTGR1.DrawString(wrdz(dx(i)), font, LGB, x, y)
-                                                    If i > 0 Then x += total
+                                                    x += total
                                                     x += SZ(dx(i)).Width
                                                 Next
                                         End Select
@@ -259,7 +259,7 @@ Public Module TextProvider
                                                         total = XSP
                                                         For i = 0 To dx.Count - 1
                                                             TXTGR1.DrawString(wrdz(dx(i)), font, LGB, x, y)
-                                                            If i > 0 Then x += total
+                                                            x += total
                                                             x += SZ(dx(i)).Width
                                                         Next
                                                     Case TextHorizontalAlignEnum.Center
@@ -277,7 +277,7 @@ Public Module TextProvider
                                                         total = XSP
                                                         For i = 0 To dx.Count - 1
                                                             TXTGR1.DrawString(wrdz(dx(i)), font, LGB, x, y)
-                                                            If i > 0 Then x += total
+                                                            x += total
                                                             x += SZ(dx(i)).Width
                                                         Next
                                                     Case TextHorizontalAlignEnum.Right
@@ -295,7 +295,7 @@ Public Module TextProvider
                                                         total = XSP
                                                         For i = 0 To dx.Count - 1
                                                             TXTGR1.DrawString(wrdz(dx(i)), font, LGB, x, y)
-                                                            If i > 0 Then x += total
+                                                            x += total
                                                             x += SZ(dx(i)).Width
                                                         Next
                                                     Case TextHorizontalAlignEnum.Justify
@@ -348,7 +348,7 @@ Public Module TextProvider
                                             total = XSP
                                             For i = 0 To dx.Count - 1
                                                 TXTGR1.DrawString(wrdz(dx(i)), font, LGB, x, y)
-                                                If i > 0 Then x += total
+                                                x += total
                                                 x += SZ(dx(i)).Width
                                             Next
                                         Case TextHorizontalAlignEnum.Center
@@ -366,7 +366,7 @@ Public Module TextProvider
                                             total = XSP
                                             For i = 0 To dx.Count - 1
                                                 TXTGR1.DrawString(wrdz(dx(i)), font, LGB, x, y)
-                                                If i > 0 Then x += total
+                                                x += total
                                                 x += SZ(dx(i)).Width
                                             Next
                                         Case TextHorizontalAlignEnum.Right
@@ -384,7 +384,7 @@ Public Module TextProvider
                                             total = XSP
                                             For i = 0 To dx.Count - 1
                                                 TXTGR1.DrawString(wrdz(dx(i)), font, LGB, x, y)
-                                                If i > 0 Then x += total
+                                                x += total
                                                 x += SZ(dx(i)).Width
                                             Next
                                     End Select
@@ -459,7 +459,7 @@ Public Module TextProvider
                                                 total = XSP
                                                 For i = 0 To dx.Count - 1
                                                     TXTGR1.DrawString(wrdz(dx(i)), font, LGB, x, y)
-                                                    If i > 0 Then x += total
+                                                    x += total
                                                     x += SZ(dx(i)).Width
                                                 Next
                                             Case TextHorizontalAlignEnum.Center
@@ -477,7 +477,7 @@ Public Module TextProvider
                                                 total = XSP
                                                 For i = 0 To dx.Count - 1
                                                     TXTGR1.DrawString(wrdz(dx(i)), font, LGB, x, y)
-                                                    If i > 0 Then x += total
+                                                    x += total
                                                     x += SZ(dx(i)).Width
                                                 Next
                                             Case TextHorizontalAlignEnum.Right
@@ -495,7 +495,7 @@ Public Module TextProvider
                                                 total = XSP
                                                 For i = 0 To dx.Count - 1
                                                     TXTGR1.DrawString(wrdz(dx(i)), font, LGB, x, y)
-                                                    If i > 0 Then x += total
+                                                    x += total
                                                     x += SZ(dx(i)).Width
                                                 Next
                                         End Select
@@ -527,7 +527,7 @@ Public Module TextProvider
                                                         total = XSP
                                                         For i = 0 To dx.Count - 1
                                                             TXTGR1.DrawString(wrdz(dx(i)), font, LGB, x, y)
-                                                            If i > 0 Then x += total
+                                                            x += total
                                                             x += SZ(dx(i)).Width
                                                         Next
                                                     Case TextHorizontalAlignEnum.Center
@@ -545,7 +545,7 @@ Public Module TextProvider
                                                         total = XSP
                                                         For i = 0 To dx.Count - 1
                                                             TXTGR1.DrawString(wrdz(dx(i)), font, LGB, x, y)
-                                                            If i > 0 Then x += total
+                                                            x += total
                                                             x += SZ(dx(i)).Width
                                                         Next
                                                     Case TextHorizontalAlignEnum.Right
@@ -563,7 +563,7 @@ Public Module TextProvider
                                                         total = XSP
                                                         For i = 0 To dx.Count - 1
                                                             TXTGR1.DrawString(wrdz(dx(i)), font, LGB, x, y)
-                                                            If i > 0 Then x += total
+                                                            x += total
                                                             x += SZ(dx(i)).Width
                                                         Next
                                                     Case TextHorizontalAlignEnum.Justify
@@ -609,7 +609,7 @@ Public Module TextProvider
                                             total = XSP
                                             For i = 0 To dx.Count - 1
                                                 TXTGR1.DrawString(wrdz(dx(i)), font, LGB, x, y)
-                                                If i > 0 Then x += total
+                                                x += total
                                                 x += SZ(dx(i)).Width
                                             Next
                                         Case TextHorizontalAlignEnum.Center
@@ -627,7 +627,7 @@ Public Module TextProvider
                                             total = XSP
                                             For i = 0 To dx.Count - 1
                                                 TXTGR1.DrawString(wrdz(dx(i)), font, LGB, x, y)
-                                                If i > 0 Then x += total
+                                                x += total
                                                 x += SZ(dx(i)).Width
                                             Next
                                         Case TextHorizontalAlignEnum.Right
@@ -645,7 +645,7 @@ Public Module TextProvider
                                             total = XSP
                                             For i = 0 To dx.Count - 1
                                                 TXTGR1.DrawString(wrdz(dx(i)), font, LGB, x, y)
-                                                If i > 0 Then x += total
+                                                x += total
                                                 x += SZ(dx(i)).Width
                                             Next
                                     End Select
@@ -787,7 +787,7 @@ Public Module TextProvider
                                             total = XSP
                                             For i = 0 To dx.Count - 1
                                                 TXTGR.DrawString(wrdz(dx(i)), font, LGB, x, y)
-                                                If i > 0 Then x += total
+                                                x += total
                                                 x += SZ(dx(i)).Width
                                             Next
                                         Case TextHorizontalAlignEnum.Center
@@ -805,7 +805,7 @@ Public Module TextProvider
                                             total = XSP
                                             For i = 0 To dx.Count - 1
                                                 TXTGR.DrawString(wrdz(dx(i)), font, LGB, x, y)
-                                                If i > 0 Then x += total
+                                                x += total
                                                 x += SZ(dx(i)).Width
                                             Next
                                         Case TextHorizontalAlignEnum.Right
@@ -823,7 +823,7 @@ Public Module TextProvider
                                             total = XSP
                                             For i = 0 To dx.Count - 1
                                                 TXTGR.DrawString(wrdz(dx(i)), font, LGB, x, y)
-                                                If i > 0 Then x += total
+                                                x += total
                                                 x += SZ(dx(i)).Width
                                             Next
                                     End Select
@@ -855,7 +855,7 @@ Public Module TextProvider
                                                     total = XSP
                                                     For i = 0 To dx.Count - 1
                                                         TXTGR.DrawString(wrdz(dx(i)), font, LGB, x, y)
-                                                        If i > 0 Then x += total
+                                                        x += total
                                                         x += SZ(dx(i)).Width
                                                     Next
                                                 Case TextHorizontalAlignEnum.Center
@@ -873,7 +873,7 @@ Public Module TextProvider
                                                     total = XSP
                                                     For i = 0 To dx.Count - 1
                                                         TXTGR.DrawString(wrdz(dx(i)), font, LGB, x, y)
-                                                        If i > 0 Then x += total
+                                                        x += total
                                                         x += SZ(dx(i)).Width
                                                     Next
                                                 Case TextHorizontalAlignEnum.Right
@@ -891,7 +891,7 @@ Public Module TextProvider
                                                     total = XSP
                                                     For i = 0 To dx.Count - 1
                                                         TXTGR.DrawString(wrdz(dx(i)), font, LGB, x, y)
-                                                        If i > 0 Then x += total
+                                                        x += total
                                                         x += SZ(dx(i)).Width
                                                     Next
                                                 Case TextHorizontalAlignEnum.Justify
@@ -937,7 +937,7 @@ Public Module TextProvider
                                         total = XSP
                                         For i = 0 To dx.Count - 1
                                             TXTGR.DrawString(wrdz(dx(i)), font, LGB, x, y)
-                                            If i > 0 Then x += total
+                                            x += total
                                             x += SZ(dx(i)).Width
                                         Next
                                     Case TextHorizontalAlignEnum.Center
@@ -955,7 +955,7 @@ Public Module TextProvider
                                         total = XSP
                                         For i = 0 To dx.Count - 1
                                             TXTGR.DrawString(wrdz(dx(i)), font, LGB, x, y)
-                                            If i > 0 Then x += total
+                                            x += total
                                             x += SZ(dx(i)).Width
                                         Next
                                     Case TextHorizontalAlignEnum.Right
@@ -973,7 +973,7 @@ Public Module TextProvider
                                         total = XSP
                                         For i = 0 To dx.Count - 1
                                             TXTGR.DrawString(wrdz(dx(i)), font, LGB, x, y)
-                                            If i > 0 Then x += total
+                                            x += total
                                             x += SZ(dx(i)).Width
                                         Next
                                 End Select
