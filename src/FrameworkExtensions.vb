@@ -1,5 +1,6 @@
 ''' <summary>
-''' Members the code calls that .NET Framework 4.8 does not have: Random.Shuffle and HttpClient.Send.
+''' Members the code calls that .NET Framework 4.8 does not have: Random.Shuffle and HttpClient.Send;
+''' and the opening of a web page, which Mono's shell start does not hand on to xdg-open.
 ''' </summary>
 Public Module FrameworkExtensions
     ''' <summary>
@@ -21,4 +22,14 @@ Public Module FrameworkExtensions
     Public Function Send(client As Net.Http.HttpClient, request As Net.Http.HttpRequestMessage) As Net.Http.HttpResponseMessage
         Return client.SendAsync(request).GetAwaiter().GetResult()
     End Function
+    ''' <summary>
+    ''' Opens the page in the default browser: through the shell on Windows, through xdg-open elsewhere.
+    ''' </summary>
+    Public Sub OpenWebPage(Page As ProcessStartInfo)
+        If Environment.OSVersion.Platform = PlatformID.Unix Then
+            Process.Start("xdg-open", Page.FileName)
+        Else
+            Process.Start(Page)
+        End If
+    End Sub
 End Module

@@ -638,7 +638,7 @@ generate:
         ' window is created.
         If DataProvider.DB_GetGlobalSetting("build") <> TheRelease Then
             MsgBox(DictionaryProvider.Message(191, SettingsProvider.LanguagesEnum.current), MsgBoxStyle.Exclamation, DictionaryProvider.Message(190, SettingsProvider.LanguagesEnum.current))
-            Process.Start(New ProcessStartInfo("https://www.puzzlehouse.example?lng=" & SettingsProvider.UiLanguage) With {.UseShellExecute = True})
+            OpenWebPage(New ProcessStartInfo("https://www.puzzlehouse.example?lng=" & SettingsProvider.UiLanguage) With {.UseShellExecute = True})
             End
         End If
 

@@ -87,7 +87,7 @@ Partial Module TheCode
                 If UserInfo.Rows(0).Item(15) = 0 Then ' not-activated
                     RunActivateLicense()
                 Else
-                    Process.Start(
+                    OpenWebPage(
                         New ProcessStartInfo($"https://www.vendor.example/{SettingsProvider.UiLanguage}") With {.UseShellExecute = True}
                     )
                 End If
