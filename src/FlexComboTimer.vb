@@ -91,6 +91,8 @@ Public Class FlexComboTimer
     Public Sub StopSession()
         SessionEnd = Now()
         CounterTimer.Enabled = False
+        ' The combo still running when the session stops counts towards the longest one.
+        LongestCombo = Math.Max(LongestCombo, CurrentComboLength)
         ' 1000 means no combo was ever counted, so it is shown as 0.
         If ShortestComboLength = 1000 Then
             ShortestComboLength = 0

@@ -129,7 +129,7 @@ Partial Module TheCode
             ' Save runs inside the Using, after all drawing. With no format given and no encoder
             ' for an in-memory bitmap, GDI+ writes PNG. The timestamp has one-second resolution,
             ' so two saves with the same values in the same second use one file name.
-            CertImage.Save(My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\AHOB\Certificate_" & UserInfo.Rows(0)(9) & "_" & course & "_" & language & "_" & sender.name & "_" & Now.ToString("yyMMddHHmmss") & ".png")
+            CertImage.Save(IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.MyDocuments, "AHOB", "Certificate_" & UserInfo.Rows(0)(9) & "_" & course & "_" & language & "_" & sender.name & "_" & Now.ToString("yyMMddHHmmss") & ".png"))
         End Using
         ' The panel and its two caption bars are built only on the first call. Later calls only
         ' swap the background image.

@@ -645,7 +645,6 @@ generate:
         ' KeyPreview lets the form receive key events before the focused child control.
         MainForm = New Form With {
             .WindowState = FormWindowState.Maximized,
-            .Bounds = Screen.PrimaryScreen.Bounds,
             .FormBorderStyle = FormBorderStyle.None,
             .Name = "Bribetro",
             .Text = "Bribetro",
@@ -657,6 +656,7 @@ generate:
         ' The background is rebuilt whenever the client area changes size, including the change
         ' caused by maximising.
         AddHandler MainForm.ClientSizeChanged, AddressOf ArrangeBackGround
+        MainForm.Bounds = Screen.PrimaryScreen.Bounds
 
         AddHandler MainForm.Load, AddressOf StartMainProcess
         AddHandler MainForm.PreviewKeyDown, AddressOf PreviewKeyHandler
