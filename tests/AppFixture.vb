@@ -89,6 +89,61 @@ Public Class AppFixture
         Click(Ui(Function() TheCode.LoginPanel("dialogok")))
     End Sub
 
+    ''' <summary>
+    ''' From the dashboard after a login: the stages button and stage 1, as a user clicks them.
+    ''' </summary>
+    Public Sub OpenStage1Sections(name As String, password As String)
+        LogIn(name, password)
+        WaitFor(Function() TheCode.AhobMainPanel IsNot Nothing AndAlso TheCode.AhobMainPanel.Visible AndAlso TheCode.UserInfo.Rows(0).Item(3) = name, 30)
+        Click(Ui(Function() TheCode.AhobMainPanel("stages")))
+        WaitFor(Function() TheCode.AhobStagesPanel IsNot Nothing AndAlso TheCode.AhobStagesPanel.Visible, 30)
+        Click(Ui(Function() TheCode.AhobStagesPanel("stage 1")))
+        WaitFor(Function() TheCode.AhobSectionsPanel IsNot Nothing AndAlso TheCode.AhobSectionsPanel.Visible, 30)
+    End Sub
+
+    ''' <summary>
+    ''' A section button's own handler (StartAhobSection) with the button as sender, for a section
+    ''' that the panel keeps locked for this user.
+    ''' </summary>
+    Public Sub StartSection(section As Integer)
+        Run("StartAhobSection", Ui(Function() TheCode.AhobSectionsPanel("section " & section)), EventArgs.Empty)
+    End Sub
+
+    ''' <summary>Runs one of TheCode's own Private Subs on the UI thread, as its caller in the program does.</summary>
+    Public Sub Run(name As String, ParamArray args() As Object)
+        Ui(Sub() RunSub(name, args))
+    End Sub
+    ''' <summary>The same, for code already on the UI thread.</summary>
+    Public Shared Sub RunSub(name As String, ParamArray args() As Object)
+        GetType(TheCode).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, args)
+    End Sub
+
+    ''' <summary>The stand-in's stored posts, oldest first, each as field name -> value.</summary>
+    Public Function Posts() As List(Of Dictionary(Of String, String))
+        Dim file As String = IO.Path.Combine(StateFolder, "posts.tsv")
+        If Not IO.File.Exists(file) Then Return New List(Of Dictionary(Of String, String))
+        Dim lines() As String = IO.File.ReadAllLines(file)
+        Dim head() As String = lines(0).Split(vbTab)
+        Return lines.Skip(1).Where(Function(l) l.Trim <> "").Select(Function(l)
+                                                                          Dim v() As String = l.Split(vbTab)
+                                                                          Return Enumerable.Range(0, head.Length).ToDictionary(Function(i) head(i), Function(i) If(i < v.Length, v(i), ""))
+                                                                      End Function).ToList
+    End Function
+
+    ''' <summary>The icon a FlexControl draws.</summary>
+    Public Shared Function Icon(c As FlexControl) As BitmapProvider.IconEnum
+        Return CType(GetType(FlexControl).GetField("IconImage_nono", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(c), BitmapProvider.IconEnum)
+    End Function
+
+    ''' <summary>The gold stars on a section's button, -1 when its stars are not shown.</summary>
+    Public Function GoldStars(section As Integer) As Integer
+        Return Ui(Function()
+                      Dim stars As List(Of FlexControl) = Enumerable.Range(1, 5).Select(Function(k) CType(TheCode.AhobSectionsPanel("section " & section & " star " & k), FlexControl)).ToList
+                      If Not stars.All(Function(s) s.Enabled) Then Return -1
+                      Return stars.Where(Function(s) Icon(s) = BitmapProvider.IconEnum.Stage_Star_Gold_Icon).Count
+                  End Function)
+    End Function
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Try
             Ui(Sub() Application.ExitThread())

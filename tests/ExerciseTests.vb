@@ -11,11 +11,6 @@ Public Class ExerciseTests
 
     Private Const Hidden As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
 
-    ''' <summary>Runs one of TheCode's own Private Subs, as its caller in the program does.</summary>
-    Private Shared Sub RunSub(name As String, ParamArray args() As Object)
-        GetType(TheCode).GetMethod(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, args)
-    End Sub
-
     Private Shared Function Field(o As Object, name As String) As Object
         Dim t As Type = o.GetType
         Do Until t.GetField(name, Hidden) IsNot Nothing
@@ -23,37 +18,6 @@ Public Class ExerciseTests
         Loop
         Return t.GetField(name, Hidden).GetValue(o)
     End Function
-
-    ''' <summary>The stand-in's stored posts, each as field name -> value.</summary>
-    Private Function Posts() As List(Of Dictionary(Of String, String))
-        Dim file As String = IO.Path.Combine(App.StateFolder, "posts.tsv")
-        Dim rows As New List(Of Dictionary(Of String, String))
-        If Not IO.File.Exists(file) Then Return rows
-        Dim lines() As String = IO.File.ReadAllLines(file)
-        Dim head() As String = lines(0).Split(vbTab)
-        For Each line In lines.Skip(1).Where(Function(l) l.Trim <> "")
-            Dim values() As String = line.Split(vbTab)
-            rows.Add(Enumerable.Range(0, head.Length).ToDictionary(Function(i) head(i), Function(i) If(i < values.Length, values(i), "")))
-        Next
-        Return rows
-    End Function
-
-    Private Sub LogInToStage1Sections()
-        App.LogIn("student1", "reading2024")
-        App.WaitFor(Function() TheCode.AhobMainPanel IsNot Nothing AndAlso TheCode.AhobMainPanel.Visible, 30)
-        App.Click(App.Ui(Function() TheCode.AhobMainPanel("stages")))
-        App.WaitFor(Function() TheCode.AhobStagesPanel IsNot Nothing AndAlso TheCode.AhobStagesPanel.Visible, 30)
-        App.Click(App.Ui(Function() TheCode.AhobStagesPanel("stage 1")))
-        App.WaitFor(Function() TheCode.AhobSectionsPanel IsNot Nothing AndAlso TheCode.AhobSectionsPanel.Visible, 30)
-    End Sub
-
-    ''' <summary>
-    ''' A section's own click handler (StartAhobSection) with its button as the sender; a new user's
-    ''' sections after the first are locked on the panel.
-    ''' </summary>
-    Private Sub StartSection(section As Integer)
-        App.Ui(Sub() RunSub("StartAhobSection", TheCode.AhobSectionsPanel("section " & section), EventArgs.Empty))
-    End Sub
 
     ''' <summary>
     ''' Clicks quiz objects as a user does: the first <paramref name="found"/> that were popped and
@@ -100,7 +64,7 @@ Public Class ExerciseTests
         App.Ui(Sub()
                    TheCode.CurrentStage = 0
                    TheCode.CurrentSection = 2
-                   RunSub("StartAhobExercise", True)
+                   AppFixture.RunSub("StartAhobExercise", True)
                    With TheCode.ExcControl
                        .ObjectCount = 4
                        .ColourCount = 1
@@ -112,7 +76,7 @@ Public Class ExerciseTests
                        .EyeCoordinationDuration = 0
                        .BPM = 300
                    End With
-                   RunSub("StartAhobExercise", False)
+                   AppFixture.RunSub("StartAhobExercise", False)
                End Sub)
         App.WaitFor(Function() TheCode.ExcInfoPanel.Visible)
     End Sub
@@ -140,7 +104,7 @@ Public Class ExerciseTests
         Next
         App.Click(App.Ui(Function() TheCode.ExercisesMenuPanel("start")))
         App.WaitFor(Function() TheCode.ExcInfoPanel IsNot Nothing AndAlso TheCode.ExcInfoPanel.Visible)
-        Dim before As Integer = Posts().Count
+        Dim before As Integer = App.Posts().Count
 
         App.Press(Keys.Space)
         Assert.True(App.Ui(Function() TheCode.ExcPanel.Visible AndAlso Not TheCode.ExcControl.CanProceed))
@@ -151,7 +115,7 @@ Public Class ExerciseTests
         App.Press(Keys.Tab)
         App.WaitFor(Function() TheCode.ExcResultPanel.Visible)
 
-        Dim all = Posts()
+        Dim all = App.Posts()
         Assert.Equal(before + 1, all.Count)
         Dim post = all.Last
         Assert.Equal({"0", "2", "50", "4", "200", "2", "1", "10000", App.Ui(Function() TheCode.ExcControl.QuizGoal).ToString},
@@ -164,7 +128,7 @@ Public Class ExerciseTests
 
     <Fact>
     Public Sub StageSectionsDeriveTheirExerciseFromTheStageHarderAsStagesRise()
-        LogInToStage1Sections()
+        App.OpenStage1Sections("student1", "reading2024")
         Dim menuObjects As Integer() = {4, 8, 12, 16, 20, 24, 28, 32}
         Dim menuTempos As Integer() = {60, 80, 90, 100, 110, 120, 130, 140, 150, 160, 180, 200, 220, 240, 260, 300}
         Dim menuDurations As Integer() = {0, 10, 20, 30, 40, 50, 60, 90}
@@ -176,7 +140,7 @@ Public Class ExerciseTests
                 ' came through the panel), then the section button's own handler.
                 Dim s As Integer = stage, sec As Integer = section
                 App.Ui(Sub() TheCode.CurrentStage = s)
-                StartSection(sec)
+                App.StartSection(sec)
                 App.WaitFor(Function() TheCode.ExcInfoPanel.Visible)
                 Dim v As Integer() = App.Ui(Function()
                                                 With TheCode.ExcControl
@@ -216,10 +180,10 @@ Public Class ExerciseTests
 
     <Fact>
     Public Sub RhythmicReadingHandsOverToTheQuizAndEscapeStopsIt()
-        LogInToStage1Sections()
+        App.OpenStage1Sections("student1", "reading2024")
         Dim shortStory As String = "One two three four five six"
 
-        StartSection(4)
+        App.StartSection(4)
         App.WaitFor(Function() TheCode.ReadingInfoPanel IsNot Nothing AndAlso TheCode.ReadingInfoPanel.Visible, 30)
         App.Ui(Sub() TheCode.Story.Rows(0).Item(14) = shortStory)
         App.Press(Keys.Space)
@@ -230,8 +194,8 @@ Public Class ExerciseTests
         Assert.InRange(readMs, 1200, 15000)
         Assert.False(App.Ui(Function() TheCode.RhythmicPanel.Visible))
 
-        Dim before As Integer = Posts().Count
-        StartSection(5)
+        Dim before As Integer = App.Posts().Count
+        App.StartSection(5)
         App.WaitFor(Function() TheCode.ReadingInfoPanel.Visible, 30)
         App.Ui(Sub() TheCode.Story.Rows(0).Item(14) = shortStory)
         App.Press(Keys.Space)
@@ -241,7 +205,7 @@ Public Class ExerciseTests
         ' Longer than the short story takes: the words stopped, so no quiz comes and nothing is stored.
         Threading.Thread.Sleep(readMs + 1000)
         Assert.True(App.Ui(Function() TheCode.AhobSectionsPanel.Visible AndAlso Not TheCode.ReadingQuizPanel.Visible AndAlso Not TheCode.RhythmicPanel.Visible))
-        Assert.Equal(before, Posts().Count)
+        Assert.Equal(before, App.Posts().Count)
     End Sub
 
     <Fact>
@@ -255,7 +219,7 @@ Public Class ExerciseTests
         Assert.Equal("+**.** 161", Quiz(3, 0))            ' three quarters
         Assert.Equal("+****. 161", Quiz(4, 0, slow:=True)) ' every object, but the quiz over its goal
 
-        Dim before As Integer = Posts().Count
+        Dim before As Integer = App.Posts().Count
         PrepareShortExercise()
         App.Press(Keys.Space)
         App.Press(Keys.Escape)
@@ -263,6 +227,6 @@ Public Class ExerciseTests
         ' Longer than the one-second popping: stopped, it never reaches the quiz or the result.
         Threading.Thread.Sleep(2000)
         Assert.True(App.Ui(Function() TheCode.ExercisesMenuPanel.Visible AndAlso Not TheCode.ExcControl.CanProceed AndAlso Not TheCode.ExcResultPanel.Visible))
-        Assert.Equal(before, Posts().Count)
+        Assert.Equal(before, App.Posts().Count)
     End Sub
 End Class

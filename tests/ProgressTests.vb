@@ -115,14 +115,14 @@ Public Class ProgressTests
 
         Assert.All(Enumerable.Range(1, 9), Sub(i) Assert.True(App.Ui(Function() Item(Sections, "section " & i).Visible)))
         Assert.False(IsOpen(Sections, "section 1"))
-        Assert.Equal(5, GoldStars(1))
+        Assert.Equal(5, App.GoldStars(1))
         ' Started sections are played again only once every stage is open.
         Assert.False(IsOpen(Sections, "section 2"))
-        Assert.Equal(2, GoldStars(2))
+        Assert.Equal(2, App.GoldStars(2))
         Assert.True(IsOpen(Sections, "section 3"))
-        Assert.Equal(-1, GoldStars(3))
+        Assert.Equal(-1, App.GoldStars(3))
         Assert.All(Enumerable.Range(4, 6), Sub(i) Assert.False(IsOpen(Sections, "section " & i)))
-        Assert.Equal(-1, GoldStars(9))
+        Assert.Equal(-1, App.GoldStars(9))
     End Sub
 
     <Fact>
@@ -165,7 +165,7 @@ Public Class ProgressTests
                    TheCode.CurrentStage = 1
                    TheCode.CurrentSection = 9
                End Sub)
-        Run("StartFindObject")
+        App.Run("StartFindObject")
         ' level, longest combo, stars (-1: the mandatory objective failed)
         For Each c In {({5, 12, -1}), ({6, 9, 0}), ({6, 10, 1}), ({8, 0, 2}), ({10, 10, 5})}
             App.Ui(Sub()
@@ -176,7 +176,7 @@ Public Class ProgressTests
             Assert.True(App.Ui(Function() Review().Visible))
             Assert.Equal(If(c(2) < 0, "review_star_bell", "review_star_pop"), App.Ui(Function() Item(Review, "mandatory objective").AccessibleName))
             Assert.Equal(If(c(2) < 0, "review_applauses_fail", "review_applauses_" & c(2)), App.Ui(Function() Item(Review, "db motivation message").AccessibleName))
-            Assert.Equal(Math.Max(c(2), 0), App.Ui(Function() Enumerable.Range(1, 5).Count(Function(k) Icon(Item(Review, "db star o" & k)) = BitmapProvider.IconEnum.Review_Star_On_Icon)))
+            Assert.Equal(Math.Max(c(2), 0), App.Ui(Function() Enumerable.Range(1, 5).Count(Function(k) AppFixture.Icon(Item(Review, "db star o" & k)) = BitmapProvider.IconEnum.Review_Star_On_Icon)))
         Next
     End Sub
 
@@ -197,7 +197,7 @@ Public Class ProgressTests
                    TheCode.CurrentStage = 15
                    TheCode.CurrentSection = 9
                End Sub)
-        Run("StartNumberSquare")
+        App.Run("StartNumberSquare")
         App.Press(Keys.Space)
         WaitShown(Game)
         App.Press(Keys.Escape)
@@ -291,7 +291,7 @@ Public Class ProgressTests
                        TheCode.UserInfo.Rows(0)(15) = 1
                        TheCode.UserInfo.Rows(0)(16) = "(" & SettingsProvider.ContentLanguage & ")"
                    End Sub)
-            Run("RunAhobSections", Item(Stages, "stage " & stage), EventArgs.Empty)
+            App.Run("RunAhobSections", Item(Stages, "stage " & stage), EventArgs.Empty)
         End If
         WaitShown(Sections)
         App.Click(Item(Sections, "section 9"))
@@ -341,7 +341,7 @@ Public Class ProgressTests
     ''' </summary>
     Private Sub ReviewStoredGame(stage As Integer, found As Integer)
         Dim puid As String = App.Ui(Function() CStr(TheCode.UserInfo.Rows(0)(2)))
-        Dim post As Dictionary(Of String, String) = StoredPosts().Last(Function(p) p("puid") = puid)
+        Dim post As Dictionary(Of String, String) = App.Posts().Last(Function(p) p("puid") = puid)
         Assert.Equal({stage.ToString, "9", "6", found.ToString}, {post("stageno"), post("sectionno"), post("gamingachievedlevel"), post("gamingaskedobjects")})
 
         Dim stars As Integer = If(App.Ui(Function() TheCode.ComboControl.LongestCombo) >= 10, 1, 0)
@@ -353,7 +353,7 @@ Public Class ProgressTests
 
         App.Press(Keys.Escape)
         WaitShown(Sections)
-        Assert.Equal(stars, GoldStars(9))
+        Assert.Equal(stars, App.GoldStars(9))
     End Sub
 
     ' ---- what the screens show ----
@@ -376,19 +376,6 @@ Public Class ProgressTests
         Return App.Ui(Function() CStr(GetType(FlexControl).GetMethod("GetMyText", Hidden).Invoke(Item(screen, name), Nothing)))
     End Function
 
-    Private Shared Function Icon(c As FlexControl) As BitmapProvider.IconEnum
-        Return CType(GetType(FlexControl).GetField("IconImage_nono", Hidden).GetValue(c), BitmapProvider.IconEnum)
-    End Function
-
-    ''' <summary>The gold stars on a section's button, -1 when its stars are not shown.</summary>
-    Private Function GoldStars(section As Integer) As Integer
-        Return App.Ui(Function()
-                          Dim stars As List(Of FlexControl) = Enumerable.Range(1, 5).Select(Function(k) Item(Sections, "section " & section & " star " & k)).ToList
-                          If Not stars.All(Function(s) s.Enabled) Then Return -1
-                          Return stars.Where(Function(s) Icon(s) = BitmapProvider.IconEnum.Stage_Star_Gold_Icon).Count
-                      End Function)
-    End Function
-
     ''' <summary>The rows the rankings grid draws: class, rank and nickname.</summary>
     Private Function Ranked() As String()
         Return App.Ui(Function()
@@ -399,18 +386,6 @@ Public Class ProgressTests
 
     Private Shared Function Board(Of T)(field As String) As T
         Return CType(GetType(FlexGameControl).GetField(field, Hidden).GetValue(TheCode.GameControl), T)
-    End Function
-
-    ''' <summary>Calls one of the program's own Subs that no button can reach in this state.</summary>
-    Private Sub Run(subName As String, ParamArray args As Object())
-        App.Ui(Sub() GetType(TheCode).GetMethod(subName, Hidden).Invoke(Nothing, args))
-    End Sub
-
-    ''' <summary>The stand-in's stored posts (StateFolder/posts.tsv), each as column name -> value.</summary>
-    Private Function StoredPosts() As List(Of Dictionary(Of String, String))
-        Dim lines As String() = IO.File.ReadAllLines(IO.Path.Combine(App.StateFolder, "posts.tsv"))
-        Dim header As String() = lines(0).Split(vbTab)
-        Return lines.Skip(1).Where(Function(l) l <> "").Select(Function(l) header.Zip(l.Split(vbTab), Function(h, x) New KeyValuePair(Of String, String)(h, x)).ToDictionary(Function(kv) kv.Key, Function(kv) kv.Value)).ToList
     End Function
 
     Private Shared Function Certificates(folder As String) As String()

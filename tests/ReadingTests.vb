@@ -15,18 +15,18 @@ Public Class ReadingTests
 
     <Fact>
     Public Sub AStoryReadAndAnsweredIsStoredAndItsStarsShowOnTheSections()
-        OpenStage1Sections("student1", "reading2024")
+        App.OpenStage1Sections("student1", "reading2024")
         App.Click(App.Ui(Function() TheCode.AhobSectionsPanel("section 1")))
         App.WaitFor(Function() TheCode.ReadingInfoPanel IsNot Nothing AndAlso TheCode.ReadingInfoPanel.Visible, 30)
-        Dim before As Integer = Posts().Count
+        Dim before As Integer = App.Posts().Count
 
         ' Eight right, one wrong, one left open.
         Dim given As String = ReadAndAnswer("RRRWRRR-RR")
 
         Dim story As Object() = App.Ui(Function() TheCode.Story.Rows(0).ItemArray)
         Dim words As Long = story(9)
-        Assert.Equal(before + 1, Posts().Count)
-        Dim post As Dictionary(Of String, String) = Posts().Last
+        Assert.Equal(before + 1, App.Posts().Count)
+        Dim post As Dictionary(Of String, String) = App.Posts().Last
         Assert.Equal({"student1", "1", "1", "80", story(1).ToString, given, story(36).ToString, story(37).ToString},
                      {post("loginname"), post("stageno"), post("sectionno"), post("readingcomprehension"), post("readingstoryid"),
                       post("readinggivenanswers"), post("performancetimegoal"), post("answeringtimegoal")})
@@ -45,12 +45,12 @@ Public Class ReadingTests
         ' Back on the sections panel the stand-in has given the section those four stars.
         App.Press(Keys.Escape)
         App.WaitFor(Function() TheCode.AhobSectionsPanel.Visible)
-        Assert.Equal(4, GoldStars(1))
+        Assert.Equal(4, App.GoldStars(1))
     End Sub
 
     <Fact>
     Public Sub RhythmicSectionReadsOnItsPanelThenHandsOverToTheQuiz()
-        OpenStage1Sections("student1", "reading2024")
+        App.OpenStage1Sections("student1", "reading2024")
         StartSection(5)
         App.Ui(Sub() TheCode.Story.Rows(0).Item(14) = "One two three four five six seven")
         Dim rt As FlexTimer = App.Ui(Function() TheCode.ReadingPanel("db reading timer"))
@@ -71,14 +71,14 @@ Public Class ReadingTests
         ' Section 5's reading goal is half as long again as the story's.
         App.Press(Keys.Tab)
         App.WaitFor(Function() TheCode.ReadingResultPanel.Visible)
-        Dim post As Dictionary(Of String, String) = Posts().Last
+        Dim post As Dictionary(Of String, String) = App.Posts().Last
         Assert.Equal({"5", CLng(readMs).ToString, CLng(CLng(App.Ui(Function() TheCode.Story.Rows(0).Item(36))) * 1.5).ToString},
                      {post("sectionno"), post("performancedurationms"), post("performancetimegoal")})
     End Sub
 
     <Fact>
     Public Sub ATeachersAOnTheResultShowsTheAnswersMarkedAndAStudentsDoesNothing()
-        OpenStage1Sections("teacher1", "akademi2024")
+        App.OpenStage1Sections("teacher1", "akademi2024")
         StartSection(1)
         Dim answers As String = "RW-WRRRRRR"
         Dim given As String = ReadAndAnswer(answers)
@@ -94,10 +94,10 @@ Public Class ReadingTests
                 Case Else : Assert.Equal("-", text)
             End Select
             Assert.Equal(If(answers(n - 1) = "R"c, BitmapProvider.IconEnum.Review_Check_Icon, BitmapProvider.IconEnum.Review_Cross_Icon),
-                         App.Ui(Function() Icon(TheCode.ReadingEvaluationPanel("db answer " & n))))
+                         App.Ui(Function() AppFixture.Icon(TheCode.ReadingEvaluationPanel("db answer " & n))))
         Next
 
-        OpenStage1Sections("student1", "reading2024")
+        App.OpenStage1Sections("student1", "reading2024")
         StartSection(8)
         ReadAndAnswer("----------")
         App.Press(Keys.A)
@@ -106,7 +106,7 @@ Public Class ReadingTests
 
     <Fact>
     Public Sub ResultStarsFollowTheCorrectAnswersAboveTheMandatoryFive()
-        OpenStage1Sections("student1", "reading2024")
+        App.OpenStage1Sections("student1", "reading2024")
         ' answers; review: mandatory, stars rt qt q1 q2 q3, episode message, motivation (eight right: the first test)
         For Each c In {({"RRRRRRRRRR", "+***** 161 review_applauses_5"}),
                        ({"RRRRWWWWRR", "+***.. 161 review_applauses_3"}),
@@ -118,29 +118,19 @@ Public Class ReadingTests
             Dim right As Integer = c(0).Count(Function(a) a = "R"c)
             Assert.Equal(c(1), Review())
             Assert.Equal({right.ToString, (right * 10).ToString}, {Shown(TheCode.ReadingResultPanel, "db corrects"), Shown(TheCode.ReadingResultPanel, "db comprehension")})
-            Dim post As Dictionary(Of String, String) = Posts().Last
+            Dim post As Dictionary(Of String, String) = App.Posts().Last
             Assert.Equal({"8", given, (right * 10).ToString}, {post("sectionno"), post("readinggivenanswers"), post("readingcomprehension")})
         Next
     End Sub
 
     ' ---- the way there ----
 
-    ''' <summary>Logs in and opens stage 1's sections panel with the clicks a user makes.</summary>
-    Private Sub OpenStage1Sections(name As String, password As String)
-        App.LogIn(name, password)
-        App.WaitFor(Function() TheCode.AhobMainPanel IsNot Nothing AndAlso TheCode.AhobMainPanel.Visible AndAlso TheCode.UserInfo.Rows(0).Item(3) = name, 30)
-        App.Click(App.Ui(Function() TheCode.AhobMainPanel("stages")))
-        App.WaitFor(Function() TheCode.AhobStagesPanel IsNot Nothing AndAlso TheCode.AhobStagesPanel.Visible, 30)
-        App.Click(App.Ui(Function() TheCode.AhobStagesPanel("stage 1")))
-        App.WaitFor(Function() TheCode.AhobSectionsPanel IsNot Nothing AndAlso TheCode.AhobSectionsPanel.Visible, 30)
-    End Sub
-
     ''' <summary>
     ''' The section button's own handler (StartAhobSection) with the button as sender; a section
     ''' the panel keeps locked for this user is started as its button would start it.
     ''' </summary>
     Private Sub StartSection(section As Integer)
-        App.Ui(Sub() GetType(TheCode).GetMethod("StartAhobSection", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Invoke(Nothing, {TheCode.AhobSectionsPanel("section " & section), EventArgs.Empty}))
+        App.StartSection(section)
         App.WaitFor(Function() TheCode.ReadingInfoPanel.Visible, 30)
     End Sub
 
@@ -185,25 +175,9 @@ Public Class ReadingTests
 
     ' ---- what the screens show ----
 
-    ''' <summary>The stand-in's stored posts, oldest first, each as field name -> value.</summary>
-    Private Function Posts() As List(Of Dictionary(Of String, String))
-        Dim file As String = IO.Path.Combine(App.StateFolder, "posts.tsv")
-        If Not IO.File.Exists(file) Then Return New List(Of Dictionary(Of String, String))
-        Dim lines() As String = IO.File.ReadAllLines(file)
-        Dim head() As String = lines(0).Split(vbTab)
-        Return lines.Skip(1).Where(Function(l) l.Trim <> "").Select(Function(l)
-                                                                          Dim v() As String = l.Split(vbTab)
-                                                                          Return Enumerable.Range(0, head.Length).ToDictionary(Function(i) head(i), Function(i) If(i < v.Length, v(i), ""))
-                                                                      End Function).ToList
-    End Function
-
     ''' <summary>The text the control draws.</summary>
     Private Function Shown(panel As FlexPanel, name As String) As String
         Return App.Ui(Function() CStr(GetType(FlexControl).GetMethod("GetMyText", Hidden).Invoke(panel(name), Nothing)))
-    End Function
-
-    Private Shared Function Icon(c As FlexControl) As BitmapProvider.IconEnum
-        Return CType(GetType(FlexControl).GetField("IconImage_nono", Hidden).GetValue(c), BitmapProvider.IconEnum)
     End Function
 
     ''' <summary>
@@ -214,22 +188,13 @@ Public Class ReadingTests
     Private Function Review() As String
         Return App.Ui(Function()
                           Dim p As FlexPanel = TheCode.ReadingResultPanel
-                          Dim s As String = If(Icon(p("mandatory objective")) = BitmapProvider.IconEnum.Review_Check_Icon, "+", "x")
+                          Dim s As String = If(AppFixture.Icon(p("mandatory objective")) = BitmapProvider.IconEnum.Review_Check_Icon, "+", "x")
                           For i = 0 To 4
-                              Dim star As Boolean = Icon(p("db star " & Stars(i))) = BitmapProvider.IconEnum.Review_Star_On_Icon
-                              Assert.Equal(star, Icon(p("db optional objective " & i + 1)) = BitmapProvider.IconEnum.Review_Check_Icon)
+                              Dim star As Boolean = AppFixture.Icon(p("db star " & Stars(i))) = BitmapProvider.IconEnum.Review_Star_On_Icon
+                              Assert.Equal(star, AppFixture.Icon(p("db optional objective " & i + 1)) = BitmapProvider.IconEnum.Review_Check_Icon)
                               s &= If(star, "*", ".")
                           Next
                           Return s & " " & CType(p("db episode message"), FlexControl).TextID & " " & p("db motivation message").AccessibleName
-                      End Function)
-    End Function
-
-    ''' <summary>The gold stars on a section's button, -1 when its stars are not shown.</summary>
-    Private Function GoldStars(section As Integer) As Integer
-        Return App.Ui(Function()
-                          Dim s As List(Of FlexControl) = Enumerable.Range(1, 5).Select(Function(k) CType(TheCode.AhobSectionsPanel("section " & section & " star " & k), FlexControl)).ToList
-                          If Not s.All(Function(x) x.Enabled) Then Return -1
-                          Return s.Where(Function(x) Icon(x) = BitmapProvider.IconEnum.Stage_Star_Gold_Icon).Count
                       End Function)
     End Function
 End Class
