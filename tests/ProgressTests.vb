@@ -19,13 +19,7 @@ Public Class ProgressTests
     Private Shared ReadOnly Review As Func(Of FlexPanel) = Function() TheCode.GameResultPanel
 
     ''' <summary>DataProvider.DB_RetrievePostPerformance's fields, in its parameter order.</summary>
-    Private Shared ReadOnly PostFields As String() = {"performancedurationms", "answersdurationms", "readingwpmgoal", "readingwpm",
-        "readingwpmassumption", "readingcomprehension", "readingstoryid", "readinggivenanswers", "poppingtotalobjects",
-        "poppingdifferentobjects", "popinterval", "gamingachievedlevel", "gamingaskedobjects", "gamingfailurecount",
-        "gaminginitiallives", "gamingliveswon", "gamingliveslost", "gamingbestfindingms", "gamingworstfindingms",
-        "gamingavgfindingms", "gamingcombocount", "gaminglongestcombolength", "gamingshortestcombolength",
-        "gamingavgcombolength", "gamelog", "attentionindex", "focusindex", "performancescore", "performancetimegoal",
-        "answeringtimegoal"}
+    Private Shared ReadOnly PostFields As String() = GetType(DataProvider).GetMethod("DB_RetrievePostPerformance").GetParameters().Take(30).Select(Function(p) p.Name.Substring(3)).ToArray
 
     Public Sub New(app As AppFixture)
         Me.App = app
