@@ -146,7 +146,11 @@ Public Class AppFixture
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Try
-            Ui(Sub() Application.ExitThread())
+            ' The looping music's player thread would otherwise keep the test domain from unloading.
+            Ui(Sub()
+                   TheCode.BGM.StopP()
+                   Application.ExitThread()
+               End Sub)
         Catch
         End Try
         If Not Server.HasExited Then Server.Kill()
