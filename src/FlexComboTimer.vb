@@ -300,7 +300,7 @@ Public Class FlexComboTimer
         AddHandler PreviewKeyDown, AddressOf TheCode.PreviewKeyHandler
 
 
-        BeginInitialisation()
+        Me.WhenFirstShown(AddressOf BeginInitialisation)
     End Sub
     Private Sub BeginInitialisation()
         ChangeScale(Nothing, Nothing)

@@ -575,14 +575,7 @@ Partial Public Class FlexControl
 
         AddHandler Me.PreviewKeyDown, AddressOf TheCode.PreviewKeyHandler
 
-        ' Mono loads a control as soon as it joins a hidden panel, before it is set up, where Windows
-        ' loads it when it is first shown; the scaling then waits for that first showing.
-        If Visible Then BeginInitialisation() Else AddHandler Me.VisibleChanged, AddressOf FirstShown
-    End Sub
-    Private Sub FirstShown(sender As Object, e As EventArgs)
-        If Not Visible Then Exit Sub
-        RemoveHandler Me.VisibleChanged, AddressOf FirstShown
-        BeginInitialisation()
+        Me.WhenFirstShown(AddressOf BeginInitialisation)
     End Sub
     ''' <summary>
     ''' Bounds are given on a 3840 x 2160 design canvas and scaled by the smaller ratio so the shape

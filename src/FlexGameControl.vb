@@ -91,7 +91,7 @@ Public Class FlexGameControl
         ' Key previews are passed to TheCode.PreviewKeyHandler instead of being handled here.
         AddHandler PreviewKeyDown, AddressOf TheCode.PreviewKeyHandler
 
-        BeginInitialisation()
+        Me.WhenFirstShown(AddressOf BeginInitialisation)
 
     End Sub
 

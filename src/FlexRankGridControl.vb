@@ -27,7 +27,7 @@ Public Class FlexRankGridControl
         AddHandler MyBase.ParentForm.SizeChanged, AddressOf ChangeScale
         AddHandler Me.ParentForm.Load, AddressOf BeginInitialisation
         AddHandler MyBase.PreviewKeyDown, AddressOf PreviewKeyHandler
-        BeginInitialisation()
+        Me.WhenFirstShown(AddressOf BeginInitialisation)
     End Sub
     Private Sub BeginInitialisation()
         ChangeScale(Nothing, Nothing)

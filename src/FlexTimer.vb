@@ -47,13 +47,7 @@ Public Class FlexTimer
         AddHandler MyBase.ParentForm.SizeChanged, AddressOf ChangeScale
         AddHandler Me.ParentForm.Load, AddressOf BeginInitialisation
         AddHandler MyBase.PreviewKeyDown, AddressOf PreviewKeyHandler
-        ' As in FlexControl: under Mono the scaling waits for the first showing.
-        If Visible Then BeginInitialisation() Else AddHandler Me.VisibleChanged, AddressOf FirstShown
-    End Sub
-    Private Sub FirstShown(sender As Object, e As EventArgs)
-        If Not Visible Then Exit Sub
-        RemoveHandler Me.VisibleChanged, AddressOf FirstShown
-        BeginInitialisation()
+        Me.WhenFirstShown(AddressOf BeginInitialisation)
     End Sub
     Private Sub BeginInitialisation()
         ChangeScale(Nothing, Nothing)

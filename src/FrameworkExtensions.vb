@@ -1,6 +1,7 @@
 ''' <summary>
 ''' Members the code calls that .NET Framework 4.8 does not have: Random.Shuffle and HttpClient.Send;
-''' and the opening of a web page, which Mono's shell start does not hand on to xdg-open.
+''' the opening of a web page, which Mono's shell start does not hand on to xdg-open; and the wait
+''' for a control's first showing, where Mono loads it early.
 ''' </summary>
 Public Module FrameworkExtensions
     ''' <summary>
@@ -31,5 +32,21 @@ Public Module FrameworkExtensions
         Else
             Process.Start(Page)
         End If
+    End Sub
+    ''' <summary>
+    ''' Runs Begin now if the control is shown, else when it is first shown. Mono loads a control as
+    ''' soon as it joins a hidden panel, before its builder has set it up, where Windows loads it
+    ''' when it is first shown.
+    ''' </summary>
+    <Runtime.CompilerServices.Extension>
+    Public Sub WhenFirstShown(Ctrl As Control, Begin As Action)
+        If Ctrl.Visible Then Begin() : Exit Sub
+        Dim Shown As EventHandler = Nothing
+        Shown = Sub(sender, e)
+                    If Not Ctrl.Visible Then Exit Sub
+                    RemoveHandler Ctrl.VisibleChanged, Shown
+                    Begin()
+                End Sub
+        AddHandler Ctrl.VisibleChanged, Shown
     End Sub
 End Module

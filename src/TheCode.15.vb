@@ -137,6 +137,9 @@ Partial Module TheCode
         ' stage of the first call.
         FlexControl.TextID = 129 + Int((CurrentStage - 1) / 7)
         FlexControl.ApplyChanges()
+        FlexControl = AhobSectionsPanel.Item("section label")
+        FlexControl.TextParameters = New String() {CurrentStage.ToString}
+        FlexControl.ApplyChanges()
         ' Column 0 is the section number, column 2 is zero for an unstarted section, and column 3
         ' is the star count. Row order matters: the first unstarted row stays playable, and every
         ' row after it is locked.

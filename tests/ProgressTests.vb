@@ -84,8 +84,11 @@ Public Class ProgressTests
         Try
             Assert.Contains("Certificate_Learner " & name & "_", saved)
             Assert.Contains("_badge a_", saved)
-            Using png As Image = Image.FromStream(New IO.MemoryStream(IO.File.ReadAllBytes(saved)))
+            Using png As New Bitmap(New IO.MemoryStream(IO.File.ReadAllBytes(saved)))
                 Assert.Equal(New Size(3840, 2160), png.Size)
+                ' The learner's name is drawn on the background in 2600 x 150 at (620, 850).
+                Dim background As Color = png.GetPixel(10, 10)
+                Assert.Contains(Enumerable.Range(0, 650 * 38).Select(Function(i) png.GetPixel(620 + 4 * (i Mod 650), 850 + 4 * (i \ 650))), Function(p) p <> background)
             End Using
         Finally
             IO.File.Delete(saved)
@@ -196,6 +199,7 @@ Public Class ProgressTests
         WaitShown(Game)
         App.Press(Keys.Escape)
         WaitShown(GameScore)
+        Assert.Equal(App.Ui(Function() AtFormScale(TheCode.GameRankControl.MyBounds)), App.Ui(Function() TheCode.GameRankControl.Bounds))
 
         App.Click(App.Ui(Function() TheCode.GameRanksCountry))
         App.Click(App.Ui(Function() TheCode.GameRanksAll))
@@ -288,6 +292,7 @@ Public Class ProgressTests
             App.Run("RunAhobSections", Item(Stages, "stage " & stage), EventArgs.Empty)
         End If
         WaitShown(Sections)
+        Assert.Equal("Stage " & stage, Shown(Sections, "section label"))
         App.Click(Item(Sections, "section 9"))
         WaitShown(GameInfo)
     End Sub
@@ -296,6 +301,9 @@ Public Class ProgressTests
     Private Sub PlayToLevel6()
         App.Press(Keys.Space)
         WaitShown(Game)
+        ' The board and the combo timer fill their places on the screen.
+        Assert.Equal(App.Ui(Function() AtFormScale(TheCode.GameControl.MyBounds)), App.Ui(Function() TheCode.GameControl.Bounds))
+        Assert.Equal(App.Ui(Function() AtFormScale(TheCode.ComboControl.MyBounds)), App.Ui(Function() TheCode.ComboControl.Bounds))
         For clicks As Integer = 1 To 500
             If App.Ui(Function() TheCode.CurrentGameLevel) >= 6 Then Exit For
             App.Ui(Sub() ClickNextTarget())
@@ -376,6 +384,12 @@ Public Class ProgressTests
                           Dim ranks As DataTable = CType(GetType(FlexRankGridControl).GetField("RanksTable", Hidden).GetValue(TheCode.GameRankControl), DataTable)
                           Return ranks.DefaultView.Cast(Of DataRowView).Select(Function(r) CStr(r("RankClass") & " " & r("UserRank") & " " & r("NickName"))).ToArray
                       End Function)
+    End Function
+
+    ''' <summary>Design bounds (3840 x 2160) at the form's scale, in pixels.</summary>
+    Private Shared Function AtFormScale(r As Rectangle) As Rectangle
+        Dim scale As Double = Math.Min(TheCode.MainForm.ClientSize.Width / 3840, TheCode.MainForm.ClientSize.Height / 2160)
+        Return New Rectangle(r.X * scale, r.Y * scale, r.Width * scale, r.Height * scale)
     End Function
 
     Private Shared Function Board(Of T)(field As String) As T
