@@ -87,7 +87,7 @@ Public Class BgMusicClass
             SongOut.Stop()
             SongOut.Dispose()
             SongLoop.Dispose()
-            SongReader.Dispose()
+            If SongReader IsNot Nothing Then SongReader.Dispose()
             SongStream.Dispose()
             SongData = Nothing
         End If
@@ -107,6 +107,7 @@ Public Class BgMusicClass
         If SettingsProvider.MusicOn = False Then Exit Sub
         If CurrentSong Is Nothing OrElse Not (Song.Equals(CurrentSong)) OrElse BgIsPlaying = False Then
             If BgIsPlaying Then StopN()
+            If Player IsNot Nothing Then Player.Stop()
             ' Null checks are needed because PlayMp3 fills MP3Reader, not SongReader, so
             ' SongReader can be Nothing here.
             If NotNull = False Then
@@ -116,6 +117,7 @@ Public Class BgMusicClass
                 End If
                 If SongLoop IsNot Nothing Then SongLoop.Dispose()
                 If SongReader IsNot Nothing Then SongReader.Dispose()
+                If MP3Reader IsNot Nothing Then MP3Reader.Dispose()
                 If SongStream IsNot Nothing Then SongStream.Dispose()
                 SongData = Nothing
             End If
@@ -197,8 +199,8 @@ Public Class BgMusicClass
     End Sub
 
     ''' <summary>
-    ''' The Volume argument is multiplied by 1000 before it reaches MCI: 1 gives 1000, and the
-    ''' default 1000 gives 1000000.
+    ''' A Volume of 0 or 1 is multiplied by 1000 before it reaches MCI, so 1 gives 1000. Larger
+    ''' values, such as the default 1000, are sent as they are.
     ''' </summary>
     Public Sub PlayFx(FileName As String, Optional Volume As Integer = 1000, Optional Channel As Integer = -1)
         If Channel = -1 Then
@@ -214,7 +216,7 @@ Public Class BgMusicClass
         CurrentFx(FxChannel) = ""
         If SettingsProvider.SoundOn Then
             Open(FileName, "wav", FxChannel)
-            mciSendString("setaudio " & FileName & FxChannel & " volume to " & Volume * 1000, 0, 0, 0)
+            mciSendString("setaudio " & FileName & FxChannel & " volume to " & If(Volume <= 1, Volume * 1000, Volume), 0, 0, 0)
             Play(FileName, False, FxChannel)
             CurrentFx(FxChannel) = FileName
         End If
