@@ -20,7 +20,7 @@ Public Module Bitmaps_Provider
             BitmapProvider.SetGraphics(g) 'Draw fine bitmaps
             Select Case Layout
                 Case BitmapLayoutEnum.None 'Centered to the 0,0 top left corner unscaled.
-                    g.DrawImage(Source, 0, 0)
+                    g.DrawImage(Source, 0, 0, Source.Width, Source.Height)
 
                 Case BitmapLayoutEnum.FitProper 'fit the bitmap to respect the aspect ratio, display it centered.
                     ' The larger ratio makes the picture cover the whole target, and the overflow
@@ -41,7 +41,7 @@ Public Module Bitmaps_Provider
                         Dim h = NewBitmap.Height
                         Dim y = Source.Height
                         For j = 0 To h Step y
-                            g.DrawImage(Source, i, j)
+                            g.DrawImage(Source, i, j, x, y)
                         Next
                     Next
             End Select
