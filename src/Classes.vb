@@ -167,15 +167,23 @@ Public Class FloatingNumbersClass : Implements IDisposable
         Using g = Graphics.FromImage(myBitmap), Brsh As New SolidBrush(Color.FromArgb(255, Red, Green, Blue))
             SetGraphics(g)
             If IsSquare Then
-                g.DrawImage(My.Resources.square_base, New Rectangle(0, 0, Size.Width, Size.Height), New Rectangle(0, 0, 236, 200), GraphicsUnit.Pixel)
+                Using BaseBmp As Image = My.Resources.square_base
+                    g.DrawImage(BaseBmp, New Rectangle(0, 0, Size.Width, Size.Height), New Rectangle(0, 0, 236, 200), GraphicsUnit.Pixel)
+                End Using
                 Using brdr As GraphicsPath = RoundedRectangle(New Size(236, 200), New RadiusClass(35, 35, 35, 35), 31, 0, GlobalScale)
                     g.FillPath(Brsh, brdr)
                 End Using
-                g.DrawImage(GetText(ThisNumber, New Size(164 * GlobalScale, 128 * GlobalScale), 1, 0, MyFont.FontFamily, 12, FontStyle.Bold, Color.White, Color.White, TextVerticalAlignEnum.Middle, TextHorizontalAlignEnum.Center, TextScalingEnum.ScaleToFitSingleLine, Nothing), 41 * GlobalScale, 41 * GlobalScale)
+                Using TextBmp As Image = GetText(ThisNumber, New Size(164 * GlobalScale, 128 * GlobalScale), 1, 0, MyFont.FontFamily, 12, FontStyle.Bold, Color.White, Color.White, TextVerticalAlignEnum.Middle, TextHorizontalAlignEnum.Center, TextScalingEnum.ScaleToFitSingleLine, Nothing)
+                    g.DrawImage(TextBmp, 41 * GlobalScale, 41 * GlobalScale)
+                End Using
             Else
-                g.DrawImage(My.Resources.number_base, New Rectangle(0, 0, Size.Width, Size.Height), New Rectangle(0, 0, 200, 200), GraphicsUnit.Pixel)
+                Using BaseBmp As Image = My.Resources.number_base
+                    g.DrawImage(BaseBmp, New Rectangle(0, 0, Size.Width, Size.Height), New Rectangle(0, 0, 200, 200), GraphicsUnit.Pixel)
+                End Using
                 g.FillEllipse(Brsh, 31 * GlobalScale, 31 * GlobalScale, 138 * GlobalScale, 138 * GlobalScale)
-                g.DrawImage(GetText(ThisNumber, New Size(128 * GlobalScale, 128 * GlobalScale), 1, 0, MyFont.FontFamily, 12, FontStyle.Bold, Color.White, Color.White, TextVerticalAlignEnum.Middle, TextHorizontalAlignEnum.Center, TextScalingEnum.ScaleToFitSingleLine, Nothing), 41 * GlobalScale, 41 * GlobalScale)
+                Using TextBmp As Image = GetText(ThisNumber, New Size(128 * GlobalScale, 128 * GlobalScale), 1, 0, MyFont.FontFamily, 12, FontStyle.Bold, Color.White, Color.White, TextVerticalAlignEnum.Middle, TextHorizontalAlignEnum.Center, TextScalingEnum.ScaleToFitSingleLine, Nothing)
+                    g.DrawImage(TextBmp, 41 * GlobalScale, 41 * GlobalScale)
+                End Using
             End If
         End Using
     End Sub
@@ -273,6 +281,9 @@ Public Class FloatingNumbersClass : Implements IDisposable
             If disposing Then
                 ' Only the own face bitmap is disposed. The shared back images stay.
                 If myBitmap IsNot Nothing Then myBitmap.Dispose()
+                FlipTimer.Enabled = False
+                FlipTimer.Dispose()
+                MyFont.Dispose()
             End If
             myBitmap = Nothing
             Location = Nothing
