@@ -61,6 +61,7 @@ Public Module DataProvider
                     ItemText = ItemText.Replace("([{eor}])", ";")
                     ' A row that ends with ([{eor}]) now ends with ";;", and both are dropped. The
                     ' last Split therefore yields no trailing empty row.
+                    If ItemText = "" Then Return t
                     ItemText &= ";"
                     ItemText = ItemText.Replace(";;", "")
                     For Each ItemRow As String In ItemText.Split(";")

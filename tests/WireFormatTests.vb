@@ -18,7 +18,8 @@ Public Class WireFormatTests
     End Sub
 
     <Fact>
-    Public Sub ParseResultsGivesNoRowsWithoutMarkers()
+    Public Sub ParseResultsGivesNoRowsWithoutMarkersOrWithNothingBetweenThem()
         Assert.Equal(0, DataProvider.ParseResults("test", "Service Unavailable", "S,S", "Result,ResultMessage").Rows.Count)
+        Assert.Equal(0, DataProvider.ParseResults("test", "([{sot}])([{eot}])", "L,S", "CityDistrictID,CityDistrictName").Rows.Count)
     End Sub
 End Class
