@@ -130,6 +130,7 @@ Public Class FlexComboTimer
         ' new value further down. If that goal ran out, the combo restarts at 1 before this find
         ' is scored.
         If ComboGoal - (Now - LastFound).TotalMilliseconds < 0 Then
+            CurrentComboLength -= 1
             LongestCombo = Math.Max(LongestCombo, CurrentComboLength)
             ' Only combos longer than 5 count towards the combo statistics. GoFail uses the same
             ' rule.
@@ -287,8 +288,9 @@ Public Class FlexComboTimer
         If IsPaused = True Then
             ' Both timestamps are moved forward by the length of the pause, so paused time does
             ' not count against the combo window or the finding times.
-            LastClicked += Now - PausedAt
-            LastFound = LastClicked
+            Dim PauseLength As TimeSpan = Now - PausedAt
+            LastClicked += PauseLength
+            LastFound += PauseLength
             IsPaused = False
         End If
     End Sub
