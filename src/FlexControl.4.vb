@@ -117,7 +117,7 @@ Partial Public Class FlexControl
         MyParagraphSpace = paragraphspace
     End Sub
     Public Sub SetLensEffect(ByVal value As Boolean)
-        ApplyLensEffect = False
+        ApplyLensEffect = value
     End Sub
     ''' <summary>
     ''' Color1 goes to the upper colour and Color2 to the lower colour of the gradient, with the
