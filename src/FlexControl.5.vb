@@ -7,6 +7,7 @@ Partial Public Class FlexControl
       ' In this mode only HotRegion is set, from the path at G_i 0. No state bitmap is built or
       ' changed.
       Using Q As Drawing2D.GraphicsPath = RoundedRectangle(0.0F, 0.0F)
+        If HotRegion IsNot Nothing Then HotRegion.Dispose()
         HotRegion = New Region(Q)
       End Using
       Exit Sub
@@ -403,7 +404,9 @@ Partial Public Class FlexControl
       For Each TX As TextBox In TextBoxCollection
         With DirectCast(TX.Tag, TagClass)
           TX.SetBounds(CInt(.Bounds.X * MyScale), CInt(.Bounds.Y * MyScale), CInt(.Bounds.Width * MyScale), CInt(.Bounds.Height * MyScale))
+          Dim oldFont As Font = TX.Font
           TX.Font = New Font(.FontFamily, .FontSize, .FontStyle)
+          Dim resetFont As Font = TX.Font
           ' The font is first reset to its design size so that TX.Height is measured with that
           ' font and not with the one from the previous pass. The ratio of target height to
           ' measured height then scales the font. Without the reset, each redraw would scale an
@@ -411,6 +414,8 @@ Partial Public Class FlexControl
           ' measures 20 at 9 pt, the new size is 30 / 20 * 9 = 13.5 pt.
           Dim newFontSize As Single = ((.Bounds.Height * MyScale) / (TX.Height)) * .FontSize
           TX.Font = New Font(.FontFamily, newFontSize, .FontStyle)
+          resetFont.Dispose()
+          If oldFont IsNot Control.DefaultFont AndAlso (TX.Parent Is Nothing OrElse oldFont IsNot TX.Parent.Font) Then oldFont.Dispose()
           TX.ForeColor = .FontColor
         End With
 
@@ -420,9 +425,13 @@ Partial Public Class FlexControl
       For Each CX As ComboBox In ComboBoxCollection
         With DirectCast(CX.Tag, TagClass)
           CX.SetBounds(CInt(.Bounds.X * MyScale), CInt(.Bounds.Y * MyScale), CInt(.Bounds.Width * MyScale), CInt(.Bounds.Height * MyScale))
+          Dim oldFont As Font = CX.Font
           CX.Font = New Font(.FontFamily, .FontSize, .FontStyle)
+          Dim resetFont As Font = CX.Font
           Dim newFontSize As Single = ((.Bounds.Height * MyScale) / (CX.Height)) * .FontSize
           CX.Font = New Font(.FontFamily, newFontSize, .FontStyle)
+          resetFont.Dispose()
+          If oldFont IsNot Control.DefaultFont AndAlso (CX.Parent Is Nothing OrElse oldFont IsNot CX.Parent.Font) Then oldFont.Dispose()
           CX.ForeColor = .FontColor
         End With
       Next
