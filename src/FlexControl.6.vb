@@ -5,7 +5,7 @@ Partial Public Class FlexControl
         ' The previous bitmap is disposed before it is replaced, so repeated redraws do not hold
         ' GDI handles.
         If b_label IsNot Nothing Then b_label.Dispose()
-        b_label = New Bitmap(MyBounds.Width, MyBounds.Height, Imaging.PixelFormat.Format32bppArgb)
+        b_label = New Bitmap(CInt(MyBounds.Width * MyScale), CInt(MyBounds.Height * MyScale), Imaging.PixelFormat.Format32bppArgb)
 
         Dim tempbmp As Bitmap
         ' An explicit LabelBitmap wins; otherwise a resource is loaded, with the UI language
@@ -35,6 +35,8 @@ Partial Public Class FlexControl
                 End Using
             End Using
         End If
+        ' A bitmap loaded from resources belongs to this method and is disposed once drawn.
+        If LabelBitmap Is Nothing Then tempbmp.Dispose()
         ' Repaints with the new label.
         Invalidate()
     End Sub
