@@ -21,7 +21,9 @@ Partial Public Class FlexControl
     ''' disposed here.
     ''' </summary>
     Public Sub StartDispose()
-        For Each c As Control In Me.Controls
+        Dim children(Me.Controls.Count - 1) As Control
+        Me.Controls.CopyTo(children, 0)
+        For Each c As Control In children
             ' The match is on the exact full type name, so only a child whose runtime type is
             ' exactly Bribetro.FlexControl goes through StartDispose; a type derived from it has
             ' another name and is only disposed. The nested call runs before c.Dispose so that the
