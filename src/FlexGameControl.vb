@@ -838,12 +838,13 @@ Public Class FlexGameControl
 
         ' Presses less than 100 ms after LastClickedAt are ignored.
         If (Now - LastClickedAt).TotalMilliseconds < 100 Then Exit Sub
+        LastClickedAt = Now
 
         Select Case TheCode.CurrentGameNo
             Case 1
 
                 For Each MyOption As GameObjectClass In Game_01_Visible_Options
-                    If MyOption.Visible AndAlso MyOption.HotRegion.IsVisible(e.Location) Then
+                    If MyOption.Visible AndAlso Not MyOption.IsClicked AndAlso MyOption.HotRegion.IsVisible(e.Location) Then
 
                         If (TheCode.UserInfo.Rows(0).Item(2) = 10009 AndAlso My.Computer.Keyboard.AltKeyDown) And My.Computer.Keyboard.CtrlKeyDown And My.Computer.Keyboard.ShiftKeyDown Or MyOption.IsMarked Then
                             TheCode.ComboControl.GoSuccess(Game_01_ComboTimers(TheCode.CurrentGameLevel - 1)(CurrentClick))
@@ -889,6 +890,7 @@ Public Class FlexGameControl
                                     If TheCode.CurrentGameLevel > 10 Or TheCode.ComboControl.LiveCount <= 0 Then
                                         TheCode.CurrentGameLevel = Math.Min(TheCode.CurrentGameLevel, 10)
                                         FinishGame()
+                                        Exit Sub
                                     End If
                                 End If
 
@@ -943,7 +945,7 @@ Public Class FlexGameControl
                                     ' This control checks LiveCount only here, after a level is
                                     ' cleared.
                                     If TheCode.CurrentGameLevel > 10 Or TheCode.ComboControl.LiveCount <= 0 Then
-                                        TheCode.CurrentGameLevel = 10
+                                        TheCode.CurrentGameLevel = Math.Min(TheCode.CurrentGameLevel, 10)
                                         FinishGame()
                                         Exit Sub
                                     End If
@@ -991,7 +993,7 @@ Public Class FlexGameControl
                                     TheCode.CurrentGameLevel += 1
 
                                     If TheCode.CurrentGameLevel > 10 Or TheCode.ComboControl.LiveCount <= 0 Then
-                                        TheCode.CurrentGameLevel = 10
+                                        TheCode.CurrentGameLevel = Math.Min(TheCode.CurrentGameLevel, 10)
                                         FinishGame()
                                         Exit Sub
                                     End If
@@ -1048,7 +1050,7 @@ Public Class FlexGameControl
                                         TheCode.CurrentGameLevel += 1
 
                                         If TheCode.CurrentGameLevel > 10 Or TheCode.ComboControl.LiveCount <= 0 Then
-                                            TheCode.CurrentGameLevel = 10
+                                            TheCode.CurrentGameLevel = Math.Min(TheCode.CurrentGameLevel, 10)
                                             ' Invalidate followed by DoEvents lets the last
                                             ' matched pair repaint before FinishGame switches
                                             ' panels.
@@ -1134,9 +1136,11 @@ Public Class FlexGameControl
         Dim AttValue As Single
         Dim FocusValue As Single
 
+        AttScore = 0
+        FocusScore = 0
+
         ' This guard keeps the divisions by FoundObjects above from dividing by zero. When nothing
-        ' was found, nothing is recorded and AttScore and FocusScore keep whatever values they
-        ' held before, which ShowReview then displays.
+        ' was found, nothing is recorded and AttScore and FocusScore stay at zero for ShowReview.
         If TheCode.ComboControl.FoundObjects > 0 Then
             ' Example: 300 found of 395 with 4 failures gives 300 / 395 × 10000 = 7594.9. That is
             ' multiplied by Max(10 - 4 + 1, 1) = 7 to give 53164.6, then divided by 10 to give

@@ -156,6 +156,47 @@ Public Class ProgressTests
     End Sub
 
     <Fact>
+    Public Sub FindObjectCountsAFoundPictureOnceAndIgnoresAPressRightAfterAnother()
+        OpenGameOfStage(1)
+        App.Press(Keys.Space)
+        WaitShown(Game)
+        ' Level 1 is four rounds of one picture; level 2 asks for two in each round.
+        For i As Integer = 1 To 4
+            Threading.Thread.Sleep(110)
+            App.Ui(Sub() ClickAt(NextTarget()))
+        Next
+        Dim found As RectangleF = App.Ui(Function() NextTarget())
+        App.Ui(Sub() ClickAt(found))
+        Threading.Thread.Sleep(110)
+        App.Ui(Sub() ClickAt(found))
+        App.Ui(Sub() ClickAt(NextTarget()))
+        Assert.Equal(2, App.Ui(Function() TheCode.CurrentGameLevel))
+        Assert.Equal(5, App.Ui(Function() TheCode.ComboControl.FoundObjects))
+        Assert.Equal(0L, App.Ui(Function() TheCode.ComboControl.FailureCount))
+        App.Press(Keys.Escape)
+        WaitShown(GameScore)
+    End Sub
+
+    <Fact>
+    Public Sub CatchNumberEndsTheComboBeforeAFindThatCameTooLate()
+        OpenGameOfStage(8)
+        App.Press(Keys.Space)
+        WaitShown(Game)
+        For i As Integer = 1 To 5
+            Threading.Thread.Sleep(110)
+            App.Ui(Sub() ClickAt(NextTarget()))
+        Next
+        ' Level 1 gives each find 1100 ms; the sixth comes later, so the combo of five ends
+        ' without it and is too short to count.
+        Threading.Thread.Sleep(1500)
+        App.Ui(Sub() ClickAt(NextTarget()))
+        Assert.Equal(5, App.Ui(Function() TheCode.ComboControl.LongestCombo))
+        Assert.Equal(0L, App.Ui(Function() TheCode.ComboControl.CombosAchieved))
+        App.Press(Keys.Escape)
+        WaitShown(GameScore)
+    End Sub
+
+    <Fact>
     Public Sub ReviewPassesFromLevel6WithAStarPerLevelFrom7AndOneForAComboOf10()
         LogInNewLearner()
         App.Ui(Sub()
@@ -306,15 +347,17 @@ Public Class ProgressTests
         Assert.Equal(App.Ui(Function() AtFormScale(TheCode.ComboControl.MyBounds)), App.Ui(Function() TheCode.ComboControl.Bounds))
         For clicks As Integer = 1 To 500
             If App.Ui(Function() TheCode.CurrentGameLevel) >= 6 Then Exit For
-            App.Ui(Sub() ClickNextTarget())
+            ' The board ignores a press that comes less than 100 ms after the last one.
+            Threading.Thread.Sleep(110)
+            App.Ui(Sub() ClickAt(NextTarget()))
         Next
         Assert.Equal(6, App.Ui(Function() TheCode.CurrentGameLevel))
         App.Press(Keys.Escape)
         WaitShown(GameScore)
     End Sub
 
-    ''' <summary>Runs on the UI thread: a left click in the middle of the next right object.</summary>
-    Private Shared Sub ClickNextTarget()
+    ''' <summary>Runs on the UI thread: the bounds of the next right object on the board.</summary>
+    Private Shared Function NextTarget() As RectangleF
         Dim target As RectangleF
         Select Case TheCode.CurrentGameNo
             Case 1
@@ -331,6 +374,11 @@ Public Class ProgressTests
                 Dim card As FloatingNumbersClass = Board(Of IEnumerable(Of FloatingNumbersClass))("Game_04_Objects").First(Function(x) x.Visible AndAlso x.IsFlipped AndAlso (open Is Nothing OrElse x.ObjName = open.ObjName))
                 target = New RectangleF(card.Location, card.Size)
         End Select
+        Return target
+    End Function
+
+    ''' <summary>Runs on the UI thread: a left click in the middle of the target.</summary>
+    Private Shared Sub ClickAt(target As RectangleF)
         Dim e As New MouseEventArgs(MouseButtons.Left, 1, CInt(target.X + target.Width / 2), CInt(target.Y + target.Height / 2), 0)
         GetType(Control).GetMethod("OnMouseDown", Hidden).Invoke(TheCode.GameControl, {e})
         GetType(Control).GetMethod("OnMouseUp", Hidden).Invoke(TheCode.GameControl, {e})
