@@ -25,10 +25,10 @@ Public Class FlexPanel
             ' client gives Min(0.5, 0.556) = 0.5.
             Dim MyScale As Single = Math.Min(Me.ParentForm.ClientSize.Width / 3840, Me.ParentForm.ClientSize.Height / 2160)
             With Me.ParentForm
-                ' Leftover space is split evenly between opposite sides. With a form height of
+                ' Leftover space is split evenly between opposite sides. With a client height of
                 ' 1200 and scale 0.5, 1200 - 1080 = 120, which gives 60 at the top and 60 at the
                 ' bottom.
-                .Padding = New Padding((.Width - (3840 * MyScale)) / 2, (.Height - (2160 * MyScale)) / 2, (.Width - (3840 * MyScale)) / 2, (.Height - (2160 * MyScale)) / 2)
+                .Padding = New Padding((.ClientSize.Width - (3840 * MyScale)) / 2, (.ClientSize.Height - (2160 * MyScale)) / 2, (.ClientSize.Width - (3840 * MyScale)) / 2, (.ClientSize.Height - (2160 * MyScale)) / 2)
             End With
 
         End If
