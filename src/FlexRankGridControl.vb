@@ -88,14 +88,14 @@ Public Class FlexRankGridControl
         ' "RankClass='country week'". If more are checked, the names run together and the last
         ' checked place sets ShowLoc. If no place is checked, ShowLoc keeps its earlier value.
         Dim Filter As String = "RankClass='"
-        ' ShowLoc is the RankSnapShot column shown in the third column. School and class both use
-        ' 8, and for class, Painter joins columns 8 and 9.
+        ' ShowLoc is the RankSnapShot column shown in the third column. School uses 8 and class
+        ' uses 9; for class, Painter joins columns 8 and 9.
         If GameRanksWorld.Checked Then Filter &= "world " : ShowLoc = 4
         If GameRanksCountry.Checked Then Filter &= "country " : ShowLoc = 5
         If GameRanksState.Checked Then Filter &= "state " : ShowLoc = 6
         If GameRanksCity.Checked Then Filter &= "city " : ShowLoc = 7
         If GameRanksSchool.Checked Then Filter &= "school " : ShowLoc = 8
-        If GameRanksClass.Checked Then Filter &= "class " : ShowLoc = 8
+        If GameRanksClass.Checked Then Filter &= "class " : ShowLoc = 9
         If GameRanksDay.Checked Then Filter &= "day"
         If GameRanksWeek.Checked Then Filter &= "week"
         If GameRanksMonth.Checked Then Filter &= "month"
@@ -148,7 +148,7 @@ Public Class FlexRankGridControl
                                         e.Graphics.DrawImage(TextProvider.GetText(CType(CurrentRow(2), Long).ToString("#,##0"), New Size(250, 50), MyScale, 0, GetFontFamily(FontsEnum.Bainsley), 12, FontStyle.Regular, Color.Black, Color.Black, TextProvider.TextVerticalAlignEnum.Middle, TextProvider.TextHorizontalAlignEnum.Right, TextProvider.TextScalingEnum.ScaleToFitSingleLine, Nothing), 5 * MyScale, (70 + (Row * 62) + 10) * MyScale)
                                         ' Names are cut to 20 characters.
                                         e.Graphics.DrawImage(TextProvider.GetText(Mid(CType(CurrentRow(3), String), 1, 20), New Size(590, 50), MyScale, 0, GetFontFamily(FontsEnum.Bainsley), 12, FontStyle.Regular, Color.Black, Color.Black, TextProvider.TextVerticalAlignEnum.Middle, TextProvider.TextHorizontalAlignEnum.Left, TextProvider.TextScalingEnum.ScaleToFitSingleLine, Nothing), 265 * MyScale, (70 + (Row * 62) + 10) * MyScale)
-                                        If ShowLoc = 8 Then ' caz class
+                                        If ShowLoc = 9 Then ' caz class
                                             e.Graphics.DrawImage(TextProvider.GetText(Mid(CurrentRow(8) & "-" & CurrentRow(9), 1, 20), New Size(590, 50), MyScale, 0, GetFontFamily(FontsEnum.Bainsley), 12, FontStyle.Regular, Color.Black, Color.Black, TextProvider.TextVerticalAlignEnum.Middle, TextProvider.TextHorizontalAlignEnum.Left, TextProvider.TextScalingEnum.ScaleToFitSingleLine, Nothing), 865 * MyScale, (70 + (Row * 62) + 10) * MyScale)
                                         Else
                                             e.Graphics.DrawImage(TextProvider.GetText(Mid(CType(CurrentRow(ShowLoc), String), 1, 20), New Size(590, 50), MyScale, 0, GetFontFamily(FontsEnum.Bainsley), 12, FontStyle.Regular, Color.Black, Color.Black, TextProvider.TextVerticalAlignEnum.Middle, TextProvider.TextHorizontalAlignEnum.Left, TextProvider.TextScalingEnum.ScaleToFitSingleLine, Nothing), 865 * MyScale, (70 + (Row * 62) + 10) * MyScale)
