@@ -53,7 +53,7 @@ Public Class FlexTimer
         ChangeScale(Nothing, Nothing)
     End Sub
     Private Sub ChangeScale(sender As Object, e As EventArgs)
-        If Not (Me.Parent Is Nothing) Then
+        If Not (Me.Parent Is Nothing) AndAlso Not (Me.ParentForm Is Nothing) Then
             Me.BackColor = Color.Transparent
             MyScale = Math.Min(Me.ParentForm.ClientSize.Width / 3840, Me.ParentForm.ClientSize.Height / 2160)
             Me.Bounds = New Rectangle(MyBounds.X * MyScale, MyBounds.Y * MyScale, MyBounds.Width * MyScale, MyBounds.Height * MyScale)
@@ -69,6 +69,10 @@ Public Class FlexTimer
     End Sub
     Public Sub StopTimer()
         CounterTimer.Enabled = False
+    End Sub
+    Private Sub ReleaseTimer(sender As Object, e As EventArgs) Handles Me.Disposed
+        CounterTimer.Enabled = False
+        CounterTimer.Dispose()
     End Sub
     Private Sub PainterTimer(sender As Object, e As EventArgs) Handles CounterTimer.Tick
         ' Elapsed time comes from the clock, not from counting ticks, so late or missed ticks do
