@@ -27,8 +27,8 @@ Public Class FxControl
     End Enum
 
     Private Sub ReShape(sender As Object, e As System.EventArgs)
-        ' Each owner resize multiplies the stored bounds by AppScale again.
-        CtlBounds = New Rectangle(CInt(CtlBounds.Left * TheCode.AppScale), CInt(CtlBounds.Top * TheCode.AppScale), CInt(CtlBounds.Width * AppScale), CInt(CtlBounds.Height * AppScale))
+        ' Each owner resize applies AppScale to the unscaled stored bounds.
+        Me.Bounds = New Rectangle(CInt(CtlBounds.Left * TheCode.AppScale), CInt(CtlBounds.Top * TheCode.AppScale), CInt(CtlBounds.Width * AppScale), CInt(CtlBounds.Height * AppScale))
     End Sub
 
     Private Sub ReDraw(sender As Object, e As System.EventArgs)
