@@ -73,8 +73,10 @@ Partial Module TheCode
                 R = X.Trim
             Case TextProvider.ProperTypeEnum.Sentencecaps
                 Dim X As String = ""
-                For Each sentence As String In R.Split(".")
-                    X &= UCase(Mid(sentence, 1, 1)) & LCase(Mid(sentence, 2)) & " "
+                Dim Parts As String() = R.Split(".")
+                For I As Integer = 0 To Parts.Length - 1
+                    Dim sentence As String = Parts(I).TrimStart
+                    X &= Space(Parts(I).Length - sentence.Length) & UCase(Mid(sentence, 1, 1)) & LCase(Mid(sentence, 2)) & If(I < Parts.Length - 1, ".", "")
                 Next
                 R = X.Trim
         End Select
@@ -434,7 +436,9 @@ Partial Module TheCode
                             Gx.FillRectangle(Br, 0, 0, Bmp.Width, Bmp.Height)
                             ' Bmp is disposed when its Using block ends, so the background gets a
                             ' clone that outlives it.
+                            Dim OldImage As Image = LoginPanel.BackgroundImage
                             LoginPanel.BackgroundImage = Bmp.Clone
+                            If OldImage IsNot Nothing Then OldImage.Dispose()
                         End Using
                     End Using
                 End Using
