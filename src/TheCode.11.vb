@@ -24,7 +24,7 @@ Partial Module TheCode
                     Select Case rslt.Rows(0)(0)
                         Case "0x00000000"
                             ' A successful login on any other station shows nothing and only
-                            ' re-enables the fields.
+                            ' re-enables the fields and the OK button.
                             Select Case Running
                                 Case "ahob k1", "ahob k2", "ahob k3", "ahob k4"
                                     If UserInfo IsNot Nothing Then UserInfo.Dispose()
@@ -77,6 +77,7 @@ Partial Module TheCode
                 ' The fields are re-enabled after every outcome.
                 DirectCast(LoginPanel("username"), TextBox).Enabled = True
                 DirectCast(LoginPanel("password"), TextBox).Enabled = True
+                LoginValidator(password, Nothing)
         End Select
     End Sub
 
