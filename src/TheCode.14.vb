@@ -28,7 +28,9 @@ Partial Module TheCode
             BitmapProvider.SetGraphics(gr)
             'Common Page
 
-            gr.DrawImage(My.Resources.certificate_base, New Rectangle(0, 0, 3840, 2160), New Rectangle(0, 0, 3840, 2160), GraphicsUnit.Pixel)
+            Using baseImage As Image = My.Resources.certificate_base
+                gr.DrawImage(baseImage, New Rectangle(0, 0, 3840, 2160), New Rectangle(0, 0, 3840, 2160), GraphicsUnit.Pixel)
+            End Using
             gr.DrawImage(TextProvider.GetText(DictionaryProvider.Message(231, SettingsProvider.LanguagesEnum.current), New Size(2600, 200), 1, 0, FontProvider.GetFontFamily(FontProvider.FontsEnum.Bainsley), 12, FontStyle.Regular, Color.FromArgb(255, 246, 181, 12), Color.FromArgb(255, 239, 146, 62), TextProvider.TextVerticalAlignEnum.Middle, TextProvider.TextHorizontalAlignEnum.Center, TextProvider.TextScalingEnum.ScaleToFitSingleLine, Nothing), 620, 350)
             ' Column 9 of the first row is the learner's name. It is also used in the file name.
             ' An empty UserInfo throws here.
