@@ -500,7 +500,7 @@ Partial Module TheCode
                     Dim s As String = GetSuffix(srcarray.GetValue(k))
                     Dim w As String = GetCoreW(srcarray.GetValue(k))
                     If w.Length < 3 Then
-                        fl = fl & " " & p & w & s
+                        fl = fl & " " & srcarray.GetValue(k)
                     Else
                         ' The same inner range as "hide first", but without Exit For, so every
                         ' inner vowel is dropped, e.g. "garden" becomes "grdn".
@@ -522,7 +522,7 @@ Partial Module TheCode
                     ' A 3-letter core has only one inner letter, so there is nothing to swap and
                     ' the word is kept as is.
                     If w.Length < 4 Then
-                        fl = fl & " " & p & w & s
+                        fl = fl & " " & srcarray.GetValue(k)
                     Else
                         ' With exactly four letters the two middle letters are swapped directly,
                         ' e.g. "word" becomes "wrod".
@@ -532,12 +532,12 @@ Partial Module TheCode
                         Else
                             Dim cutfirst, cutsecond As Integer
                             Dim tempstring As String = ""
-                            For j As Integer = 1 To w.Length * 2
+                            For j As Integer = 1 To w.Length * 2 + 1
 generate:
                                 ' MyRandom.Next excludes its upper bound, so only positions 2
                                 ' through Length-2 are swapped: the first letter and the last two
                                 ' letters stay in place. For a 7-letter word that is positions 2
-                                ' to 5, shuffled by 14 swaps.
+                                ' to 5, shuffled by 15 swaps.
                                 cutfirst = MyRandom.Next(2, w.Length - 1)
                                 cutsecond = MyRandom.Next(2, w.Length - 1)
                                 ' Both picks must differ. A 5-letter core still has two choices (2

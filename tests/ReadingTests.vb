@@ -123,7 +123,22 @@ Public Class ReadingTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub ScrambledStoriesChangeEveryLongWordAndKeepTokensWithoutLettersOnce()
+        ' Section 7 scrambles: a five-letter core gets its second and third letters swapped.
+        Assert.Equal("huose - 42 qiuck.", App.Ui(Function() Scrambled(7, 1, "house - 42 quick.")))
+        ' Section 6 past stage 21 drops every inner vowel.
+        Assert.Equal("grdn - 7", App.Ui(Function() Scrambled(6, 22, "garden - 7")))
+    End Sub
+
     ' ---- the way there ----
+
+    ''' <summary>Runs on the UI thread: the story text as the section and stage show it.</summary>
+    Private Shared Function Scrambled(section As Integer, stage As Integer, text As String) As String
+        TheCode.CurrentSection = section
+        TheCode.CurrentStage = stage
+        Return TheCode.ScrambleStory(text)
+    End Function
 
     ''' <summary>
     ''' The section button's own handler (StartAhobSection) with the button as sender; a section
