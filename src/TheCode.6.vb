@@ -28,7 +28,7 @@ Partial Module TheCode
                 Next
                 ' Maps the maximum to the top margin. With H = 120 and MaxQ = 50, ay = 2, so 50
                 ' plots at y = 10 and 0 at y = 110.
-                ay = (H - 20) / MaxQ
+                ay = If(MaxQ = 0, 0.0F, (H - 20) / MaxQ)
                 ' The step divides by the point count. With W = 220 and five points, the last
                 ' point lands at x = 170.
                 mx = (W - 20) / EA.Length
@@ -59,7 +59,7 @@ Partial Module TheCode
             If AA.Length < 3 Then
                 GR.DrawLine(MaxWPN, 10, H - 10, W - 20, H - 10)
             Else
-                ay = (H - 20) / MaxW
+                ay = If(MaxW = 0, 0.0F, (H - 20) / MaxW)
                 mx = (W - 20) / AA.Length
                 For I = 1 To AA.Length - 1
                     GR.DrawLine(MaxWPN, (I - 1) * mx + 10, H - CSng(AA(I - 1)) * ay - 10, I * mx + 10, H - CSng(AA(I)) * ay - 10)
@@ -68,7 +68,7 @@ Partial Module TheCode
             If FA.Length < 3 Then
                 GR.DrawLine(MaxfPN, 10, H - 10, W - 20, H - 10)
             Else
-                ay = (H - 20) / Maxf
+                ay = If(Maxf = 0, 0.0F, (H - 20) / Maxf)
                 mx = (W - 20) / FA.Length
                 For I = 1 To FA.Length - 1
                     GR.DrawLine(MaxfPN, (I - 1) * mx + 10, H - CSng(FA(I - 1)) * ay - 10, I * mx + 10, H - CSng(FA(I)) * ay - 10)
