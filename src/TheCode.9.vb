@@ -320,6 +320,7 @@ Partial Module TheCode
             TC = NewUserField.Tag
             If CI < 0 Then
                 If NewUserCombo.DataSource IsNot Nothing Then NewUserCombo.DataSource.dispose()
+                NewUserCombo.DataSource = Nothing
                 NewUserCombo.Enabled = False
                 NewUserField.Enabled = True
             Else
@@ -407,6 +408,7 @@ Partial Module TheCode
             TC = NewUserField.Tag
             If CI < 0 Then
                 If NewUserCombo.DataSource IsNot Nothing Then NewUserCombo.DataSource.dispose()
+                NewUserCombo.DataSource = Nothing
                 NewUserCombo.Enabled = False
                 NewUserField.Enabled = True
             Else
@@ -472,6 +474,7 @@ Partial Module TheCode
             TC = NewUserField.Tag
             If CI < 0 Then
                 If NewUserCombo.DataSource IsNot Nothing Then NewUserCombo.DataSource.dispose()
+                NewUserCombo.DataSource = Nothing
                 NewUserCombo.Enabled = False
                 NewUserField.Enabled = True
             Else

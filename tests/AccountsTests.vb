@@ -88,6 +88,27 @@ Public Class AccountsTests
     End Sub
 
     <Fact>
+    Public Sub AStudentWhoseCityIsTypedInsteadHasNoSchoolUntilOneIsTyped()
+        FillSignUp(NewName(), "pass1234")
+        App.Click(App.Ui(Function() TheCode.CreateUser("newuser student")))
+        Dim proceed As Func(Of Boolean) = Function() App.Ui(Function() CType(TheCode.CreateUser("proceed"), FlexControl).IsEnabled)
+        App.Ui(Sub()
+                   TheCode.CreateUser("newuser grade").Text = "4"
+                   TheCode.CreateUser("newuser class").Text = "B"
+                   Pick("newuser schoolcombo", 2)
+               End Sub)
+        Assert.True(proceed())
+        ' "Other" city: the city is typed, and the school list of the city picked before is gone.
+        App.Ui(Sub()
+                   Pick("newuser citycombo", 1)
+                   TheCode.CreateUser("newuser cityname").Text = "Gamma"
+               End Sub)
+        Assert.False(proceed())
+        App.Ui(Sub() TheCode.CreateUser("newuser schoolname").Text = "Lake School")
+        Assert.True(proceed())
+    End Sub
+
+    <Fact>
     Public Sub LoginOpensTheDashboardRefusesAndBlocksAWrongPairAndLocksAfterRepeatedFailures()
         ' A user of its own, so that locking it disturbs no other test.
         Dim name As String = NewName()
@@ -184,6 +205,21 @@ Public Class AccountsTests
     ''' its button, a place picked in each list) and "proceed"; ends on the message it shows.
     ''' </summary>
     Private Sub SignUp(name As String, password As String)
+        FillSignUp(name, password)
+        App.Click(App.Ui(Function() TheCode.CreateUser("newuser nostudent")))
+        Assert.True(App.Ui(Function() CType(TheCode.CreateUser("proceed"), FlexControl).IsEnabled), "the form did not accept its fields")
+        App.Click(App.Ui(Function() TheCode.CreateUser("proceed")))
+        App.WaitFor(Function() TheCode.FlexMessage IsNot Nothing AndAlso TheCode.FlexMessage.Visible)
+    End Sub
+
+    ''' <summary>Runs on the UI thread: picks a list's entry as a user does.</summary>
+    Private Shared Sub Pick(list As String, index As Integer)
+        Dim c = CType(TheCode.CreateUser(list), ComboBox)
+        c.SelectedIndex = index
+        GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, {EventArgs.Empty})
+    End Sub
+
+    Private Sub FillSignUp(name As String, password As String)
         App.Ui(Sub() TheCode.SwitchTo(TheCode.MainPanel))
         App.Click(App.Ui(Function() TheCode.MainPanel("ahob k1")))
         App.WaitFor(Function() TheCode.AhobLoginPanel IsNot Nothing AndAlso TheCode.AhobLoginPanel.Visible)
@@ -199,14 +235,8 @@ Public Class AccountsTests
                    TheCode.CreateUser("newuser email").Text = "deniz@example.org"
                    ' The first real entry of each list (after the "select" and "other" rows).
                    For Each list In {"newuser countrycombo", "newuser statecombo", "newuser citycombo"}
-                       Dim c = CType(TheCode.CreateUser(list), ComboBox)
-                       c.SelectedIndex = 2
-                       GetType(ComboBox).GetMethod("OnSelectionChangeCommitted", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(c, {EventArgs.Empty})
+                       Pick(list, 2)
                    Next
                End Sub)
-        App.Click(App.Ui(Function() TheCode.CreateUser("newuser nostudent")))
-        Assert.True(App.Ui(Function() CType(TheCode.CreateUser("proceed"), FlexControl).IsEnabled), "the form did not accept its fields")
-        App.Click(App.Ui(Function() TheCode.CreateUser("proceed")))
-        App.WaitFor(Function() TheCode.FlexMessage IsNot Nothing AndAlso TheCode.FlexMessage.Visible)
     End Sub
 End Class
