@@ -141,7 +141,7 @@ Partial Module TheCode
   Public bpm_200 As New SongInfoClass("E200_bpm100_256beats_153600_24", 256, 200, 153600)
   Public bpm_220 As New SongInfoClass("E220_bpm110_240beats_130909_04", 240, 220, 130909)
   Public bpm_240 As New SongInfoClass("E240_bpm120_288beats_144000_27", 288, 240, 144000)
-  Public bpm_260 As New SongInfoClass("E260_bpm130_256beats_118154_06", 256, 260, 118514)
+  Public bpm_260 As New SongInfoClass("E260_bpm130_256beats_118154_06", 256, 260, 118154)
   Public bpm_270 As New SongInfoClass("E270_bpm135_288beats_128000_08", 288, 270, 128000)
   Public bpm_280 As New SongInfoClass("E280_bpm140_352beats_150857_31", 352, 280, 150857)
   Public bpm_300 As New SongInfoClass("E300_bpm100_192beats_115200_03", 192, 300, 115200)
