@@ -1,5 +1,5 @@
 ''' <summary>
-''' Issue 4: the jobs that rest on the learner's progress (dashboard, stages and badges, the
+''' The jobs that rest on the learner's progress (dashboard, stages and badges, the
 ''' certificate, sections, the four games and their rankings), run through the program's own
 ''' screens against the server's stand-in. Each test signs up a learner of its own, so what other
 ''' tests store does not change what it sees.

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Issue 6: the reading flow (StartReading, StartReadingQuiz, StartReadReview, the review on
+''' The reading flow (StartReading, StartReadingQuiz, StartReadReview, the review on
 ''' ResultShowTimer and EvaluateReadingQuiz), from StartAhobRead through the program's own keys and
 ''' clicks, with the server's stand-in storing the posts.
 ''' </summary>
