@@ -162,8 +162,7 @@ Public Class ProgressTests
         WaitShown(Game)
         ' Level 1 is four rounds of one picture; level 2 asks for two in each round.
         For i As Integer = 1 To 4
-            Threading.Thread.Sleep(110)
-            App.Ui(Sub() ClickAt(NextTarget()))
+            ClickNextTarget()
         Next
         Dim found As RectangleF = App.Ui(Function() NextTarget())
         App.Ui(Sub() ClickAt(found))
@@ -183,8 +182,7 @@ Public Class ProgressTests
         App.Press(Keys.Space)
         WaitShown(Game)
         For i As Integer = 1 To 5
-            Threading.Thread.Sleep(110)
-            App.Ui(Sub() ClickAt(NextTarget()))
+            ClickNextTarget()
         Next
         ' Level 1 gives each find 1100 ms; the sixth comes later, so the combo of five ends
         ' without it and is too short to count.
@@ -347,13 +345,18 @@ Public Class ProgressTests
         Assert.Equal(App.Ui(Function() AtFormScale(TheCode.ComboControl.MyBounds)), App.Ui(Function() TheCode.ComboControl.Bounds))
         For clicks As Integer = 1 To 500
             If App.Ui(Function() TheCode.CurrentGameLevel) >= 6 Then Exit For
-            ' The board ignores a press that comes less than 100 ms after the last one.
-            Threading.Thread.Sleep(110)
-            App.Ui(Sub() ClickAt(NextTarget()))
+            ClickNextTarget()
         Next
         Assert.Equal(6, App.Ui(Function() TheCode.CurrentGameLevel))
         App.Press(Keys.Escape)
         WaitShown(GameScore)
+    End Sub
+
+    ''' <summary>A click on the next right object, once the board takes presses again.</summary>
+    Private Sub ClickNextTarget()
+        ' The board ignores a press that comes less than 100 ms after the last one.
+        Threading.Thread.Sleep(110)
+        App.Ui(Sub() ClickAt(NextTarget()))
     End Sub
 
     ''' <summary>Runs on the UI thread: the bounds of the next right object on the board.</summary>
