@@ -52,6 +52,8 @@ Public Class ExerciseTests
                               Assert.Equal(star, icon("db optional objective " & i) = BitmapProvider.IconEnum.Review_Check_Icon)
                               s &= If(star, "*", ".")
                           Next
+                          ' Drawn with this run's counts, not those of an earlier run.
+                          Assert.Equal(CType(p("db objects"), FlexControl).DNA, CStr(Field(p("db objects"), "LastAppliedDna")))
                           Return s & " " & CType(p("db episode message"), FlexControl).TextID
                       End Function)
     End Function
@@ -98,8 +100,8 @@ Public Class ExerciseTests
         App.WaitFor(Function() TheCode.AhobMainPanel IsNot Nothing AndAlso TheCode.AhobMainPanel.Visible, 30)
         App.Click(App.Ui(Function() TheCode.AhobMainPanel("excercises")))
         App.WaitFor(Function() TheCode.ExercisesMenuPanel IsNot Nothing AndAlso TheCode.ExercisesMenuPanel.Visible, 30)
-        ' Four objects, one colour, ten seconds of left-right only, at 300 bpm.
-        For Each choice In {"objects 1", "colors 1", "leftright 2", "updown 1", "corners 1", "rotation 1", "random 1", "coordination 1", "tempo 16"}
+        ' Four objects, two colours, ten seconds of left-right only, at 300 bpm.
+        For Each choice In {"objects 1", "colors 2", "leftright 2", "updown 1", "corners 1", "rotation 1", "random 1", "coordination 1", "tempo 16"}
             App.Click(App.Ui(Function() TheCode.ExercisesMenuPanel(choice)))
         Next
         App.Click(App.Ui(Function() TheCode.ExercisesMenuPanel("start")))
@@ -124,6 +126,11 @@ Public Class ExerciseTests
         Assert.InRange(CLng(post("performancedurationms")), 9500, 20000)
         Assert.Contains("300", post("gamelog"))
         Assert.Contains("2", App.Ui(Function() CStr(Field(TheCode.ExcResultPanel("db found objects"), "MyText"))))
+        ' The briefing's tempo is this run's, and each label is drawn with what the run set on it.
+        Assert.StartsWith("300 ", App.Ui(Function() CStr(Field(TheCode.ExcInfoPanel("db bpm"), "MyText"))))
+        For Each c As FlexControl In App.Ui(Function() New Object() {TheCode.ExcInfoPanel("db bpm"), TheCode.ExcResultPanel("db quiz time"), TheCode.ExcResultPanel("db objects")})
+            Assert.Equal(App.Ui(Function() c.DNA), App.Ui(Function() CStr(Field(c, "LastAppliedDna"))))
+        Next
     End Sub
 
     <Fact>
