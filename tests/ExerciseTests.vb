@@ -20,6 +20,14 @@ Public Class ExerciseTests
     End Function
 
     ''' <summary>
+    ''' The label's last drawing was made from what is set on it now: ApplyChanges ran after the
+    ''' last change. Call it on the UI thread.
+    ''' </summary>
+    Private Shared Sub AssertDrawnAsSet(label As FlexControl)
+        Assert.Equal(label.DNA, CStr(Field(label, "LastAppliedDna")))
+    End Sub
+
+    ''' <summary>
     ''' Clicks quiz objects as a user does: the first <paramref name="found"/> that were popped and
     ''' <paramref name="wrong"/> that were not.
     ''' </summary>
@@ -53,7 +61,7 @@ Public Class ExerciseTests
                               s &= If(star, "*", ".")
                           Next
                           ' Drawn with this run's counts, not those of an earlier run.
-                          Assert.Equal(CType(p("db objects"), FlexControl).DNA, CStr(Field(p("db objects"), "LastAppliedDna")))
+                          AssertDrawnAsSet(p("db objects"))
                           Return s & " " & CType(p("db episode message"), FlexControl).TextID
                       End Function)
     End Function
@@ -128,9 +136,11 @@ Public Class ExerciseTests
         Assert.Contains("2", App.Ui(Function() CStr(Field(TheCode.ExcResultPanel("db found objects"), "MyText"))))
         ' The briefing's tempo is this run's, and each label is drawn with what the run set on it.
         Assert.StartsWith("300 ", App.Ui(Function() CStr(Field(TheCode.ExcInfoPanel("db bpm"), "MyText"))))
-        For Each c As FlexControl In App.Ui(Function() New Object() {TheCode.ExcInfoPanel("db bpm"), TheCode.ExcResultPanel("db quiz time"), TheCode.ExcResultPanel("db objects")})
-            Assert.Equal(App.Ui(Function() c.DNA), App.Ui(Function() CStr(Field(c, "LastAppliedDna"))))
-        Next
+        App.Ui(Sub()
+                   AssertDrawnAsSet(TheCode.ExcInfoPanel("db bpm"))
+                   AssertDrawnAsSet(TheCode.ExcResultPanel("db quiz time"))
+                   AssertDrawnAsSet(TheCode.ExcResultPanel("db objects"))
+               End Sub)
     End Sub
 
     <Fact>
